@@ -1,0 +1,76 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text
+
+Imports Microsoft.Office.Interop.Excel
+Imports Newtonsoft.Json
+
+Module OCRModule
+    Private Const OCR_SHEET_NAME As String = "OCR"
+
+    Public Sub PerformOCR()
+        Dim localSourceFileDialog = New OpenFileDialog()
+        If localSourceFileDialog.ShowDialog() = DialogResult.OK Then
+            ROCR(localSourceFileDialog.FileName)
+
+        End If
+    End Sub
+
+    Private Sub ROCR(filePath As String)
+        Dim username As String = Decrypt(OCR_USERNAME_KEY)
+        Dim licenseCode As String = Decrypt(OCR_LICENSE_CODE)
+
+        Dim request As HttpWebRequest = CType(WebRequest.Create("http://www.ocrwebservice.com/restservices/processDocument?language=english&gettext=true&outputformat=xlsx"), HttpWebRequest)
+        request.Method = "POST"
+        request.Headers.Add(HttpRequestHeader.Authorization, $"Basic {Convert.ToBase64String(Encoding.Default.GetBytes($"{username}:{licenseCode}"))}")
+        Try
+            Dim pdfBytes As Byte() = File.ReadAllBytes(filePath)
+            Using requestStream As Stream = request.GetRequestStream()
+                requestStream.Write(pdfBytes, 0, pdfBytes.Length)
+            End Using
+
+            Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
+            Dim streamReader As New StreamReader(response.GetResponseStream())
+            Dim responseParsed As String = streamReader.ReadToEnd()
+            Dim ocrResponse As OCRResponse = JsonConvert.DeserializeObject(Of OCRResponse)(responseParsed)
+            CopyOCRFromExcelFile(ocrResponse)
+        Catch webEx As WebException
+            Throw New Exception($"Failed to perform OCR.{vbCrLf}Reason: {webEx.Message}")
+
+        End Try
+    End Sub
+
+    Private Sub CopyOCRFromExcelFile(ocrResponse As OCRResponse)
+        Dim request As HttpWebRequest = CType(WebRequest.Create(ocrResponse.OutputFileUrl), HttpWebRequest)
+        request.Method = "GET"
+
+        Dim url = New Uri(ocrResponse.OutputFileUrl)
+        Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
+        Dim downloadPath As String = $"{Path.GetTempPath()}/{Path.GetFileName(url.LocalPath)}"
+        SaveToFile(downloadPath, response.GetResponseStream())
+        Try
+            ToggleApplicationSilentMode(True)
+            Dim activeSheets As Sheets = Globals.ThisAddIn.Application.ActiveWorkbook.Sheets
+            Dim activeSheet As Worksheet = Globals.ThisAddIn.Application.ActiveWorkbook.ActiveSheet
+            Dim excelWorkbook As Workbook = Globals.ThisAddIn.Application.Workbooks.Open(downloadPath, [ReadOnly]:=True)
+            Try
+                Dim excelWorksheet = CType(excelWorkbook.Sheets.Item(1), Worksheet)
+                excelWorksheet.Name = DateTime.Now.Ticks
+                excelWorksheet.Copy(After:=activeSheet)
+                If SheetExists(OCR_SHEET_NAME, activeSheets) Then
+                    CType(activeSheets.Item(OCR_SHEET_NAME), Worksheet).Delete()
+                End If
+
+                CType(activeSheets.Item(excelWorksheet.Name), Worksheet).Name = OCR_SHEET_NAME
+            Finally
+                excelWorkbook.Close(SaveChanges:=False)
+
+            End Try
+        Finally
+            ToggleApplicationSilentMode(False)
+            File.Delete(downloadPath)
+
+        End Try
+    End Sub
+
+End Module

@@ -14,6 +14,18 @@ Module ChangeTrackerModule
     Public Sub ChangeTracker()
         EnableOrDisableChangeTracker(Not changeTrackerEnabled)
     End Sub
+    Public Sub EnableOrDisableChangeTracker(enable As Boolean)
+        Dim application = Globals.ThisAddIn.Application
+        ' Unhooking first keeps each handler hooked at most once.
+        RemoveHandler application.SheetSelectionChange, AddressOf SelectionChange
+        RemoveHandler application.SheetChange, AddressOf SheetChange
+        If enable Then
+            AddHandler application.SheetSelectionChange, AddressOf SelectionChange
+            AddHandler application.SheetChange, AddressOf SheetChange
+        End If
+        changeTrackerEnabled = enable
+        Globals.Ribbons.Ribbon1.ChangeTrackerButton.Image = IIf(enable, My.Resources.Change_Tracker_On, My.Resources.Change_Tracker_Off)
+    End Sub
     Private Sub SelectionChange(ByVal sh As Object, ByVal target As Excel.Range)
         ' Only single-cell selections outside the tracker sheet are armed, so multi-cell edits are
         ' never logged. CountLarge avoids the overflow that Count hits on very large selections.

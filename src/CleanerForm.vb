@@ -14,7 +14,7 @@ Public Class CleanerForm
         CenterToParent()
 
         ' Any setting other than ActiveSheetOnly selects All Sheets.
-        If cleanerSettings.TargetSheet = TargetSheetOption.ActiveSheetOnly Then
+        If cleanerSettings.TargetSheet = TargetSheet.ACTIVE_SHEET Then
             ActiveSheetRadioButton.Checked = True
         Else
             AllSheetsRadioButton.Checked = True

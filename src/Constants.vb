@@ -48,13 +48,13 @@ Public Class Constants
     'NOTE for excel column width 1 pixel = 7.12 unit of column width
     Public Shared ReadOnly WIDTH_PIXEL_RATIO As Double = 7.12
 
-    Public Shared ReadOnly SYMMETRIC_KEY As String = "YOUR_SYMMETRIC_KEY_HERE"
-    Public Shared ReadOnly SQL_SERVER_USERNAME As Byte() = New Byte() {}
-    Public Shared ReadOnly SQL_SERVER_PASSWORD As Byte() = New Byte() {}
-    Public Shared ReadOnly OCR_USERNAME_KEY As Byte() = New Byte() {}
-    Public Shared ReadOnly OCR_LICENSE_CODE As Byte() = New Byte() {}
+    Public Shared ReadOnly SYMMETRIC_KEY As String = "DalmeVexLocalStandInKey-32-bytes"
+    Public Shared ReadOnly SQL_SERVER_USERNAME As Byte() = New Byte() {112, 173, 206, 126, 67, 207, 15, 172, 235, 27, 241, 160, 34, 136, 162, 158}
+    Public Shared ReadOnly SQL_SERVER_PASSWORD As Byte() = New Byte() {233, 86, 157, 209, 140, 222, 184, 130, 84, 133, 171, 230, 139, 220, 146, 0}
+    Public Shared ReadOnly OCR_USERNAME_KEY As Byte() = New Byte() {247, 76, 71, 0, 139, 44, 47, 40, 27, 160, 96, 45, 63, 202, 88, 88}
+    Public Shared ReadOnly OCR_LICENSE_CODE As Byte() = New Byte() {103, 242, 192, 82, 71, 0, 224, 118, 47, 11, 214, 120, 229, 86, 216, 217, 252, 66, 228, 85, 7, 244, 73, 147, 216, 70, 115, 213, 224, 85, 247, 118}
 
-    Public Shared ReadOnly GOOGLE_MAPS_API_KEY As Byte() = New Byte() {}
-    Public Shared ReadOnly OPEN_AI_TOKEN As Byte() = New Byte() {}
+    Public Shared ReadOnly GOOGLE_MAPS_API_KEY As Byte() = New Byte() {203, 41, 72, 255, 29, 181, 26, 31, 110, 215, 176, 170, 7, 252, 107, 104, 106, 131, 112, 105, 220, 170, 194, 16, 149, 69, 33, 76, 197, 172, 118, 150}
+    Public Shared ReadOnly OPEN_AI_TOKEN As Byte() = New Byte() {65, 207, 136, 17, 46, 61, 32, 85, 139, 238, 149, 198, 220, 190, 226, 33, 29, 142, 137, 71, 217, 148, 206, 43, 245, 63, 125, 143, 166, 62, 113, 53}
 
 End Class

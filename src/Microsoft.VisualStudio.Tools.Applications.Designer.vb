@@ -1,28 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-''' <summary>
-'''   Represents the collection of Ribbon classes on the project's ThisRibbonCollection. This class cannot be inherited.
-''' </summary>
-Partial Friend NotInheritable Class ThisRibbonCollection
-  Inherits Global.Microsoft.Office.Tools.Ribbon.RibbonCollectionBase
-
-  <System.Diagnostics.DebuggerNonUserCode()> _
-  Friend Sub New(ByVal factory As Global.Microsoft.Office.Tools.Ribbon.RibbonFactory)
-    MyBase.New(factory)
-  End Sub
-
-  ''' <summary>
-  '''   Gets the <see cref="Ribbon1"/> Ribbon.
-  ''' </summary>
-  <System.Diagnostics.DebuggerNonUserCode()> _
-  Public ReadOnly Property Ribbon1() As Ribbon1
-    Get
-      Return Me.GetRibbon(Of Ribbon1)()
-    End Get
-  End Property
-End Class
-
 <System.Diagnostics.DebuggerNonUserCode(), _
  System.CodeDom.Compiler.GeneratedCode("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "17.0.0.0")> _
 Partial Friend NotInheritable Class Globals

@@ -47,9 +47,19 @@ Public Class RangeSelectionForm
 
     Public Delegate Sub ConfirmSelectedRangeEventHandler(selectedRange As Excel.Range, action As Action(Of Excel.Range))
 
-    Private Sub RangeSelectionForm_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub RangeSelectionForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Follow the sheet's selection while the form is open, starting from the current one.
+        SelectedRange = Globals.ThisAddIn.Application.Selection
+        AddHandler Globals.ThisAddIn.Application.SheetSelectionChange, AddressOf Sheet_SelectionChanged
+    End Sub
+
+    Private Sub RangeSelectionForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         ' Stop list boxes monitoring selection changes
         CancelRangeSelection()
+    End Sub
+
+    Private Sub CancelRangeSelection()
+        RemoveHandler Globals.ThisAddIn.Application.SheetSelectionChange, AddressOf Sheet_SelectionChanged
     End Sub
 
     Private Sub OkButton_Click(sender As Object, e As EventArgs) Handles OkButton.Click
@@ -146,4 +156,19 @@ Public Class RangeSelectionForm
         ' Make button back into select range button
         SelectRangeButton.Image = My.Resources.Select_Range
     End Sub
+End Class
+
+''' <summary>
+''' What RangeSelectionForm restores when it expands again.
+''' </summary>
+Friend Class FormState
+    Public Property ClientSize As Size
+    Public Property FormBorderStyle As FormBorderStyle
+    Public Property ControlBox As Boolean
+End Class
+
+Friend Class ControlState
+    Public Property Top As Integer
+    Public Property Left As Integer
+    Public Property Anchor As AnchorStyles
 End Class

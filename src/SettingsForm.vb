@@ -28,7 +28,7 @@ Public Class SettingsForm
         SubjectColorButton.BackColor = mapSettings.SubjectColor
         CompColorButton.BackColor = mapSettings.CompColor
         ' Any unit other than KILOMETERS is shown as miles.
-        If mapSettings.DistanceUnit = DistanceUnit.KILOMETERS Then
+        If mapSettings.DistanceUnit = DistanceUnit.KILOMETER Then
             KilometerRadioButton.Checked = True
         Else
             MileRadioButton.Checked = True

@@ -38,6 +38,7 @@ Public Module Utils
         Return Globals.ThisAddIn.Application.ActiveWorkbook IsNot Nothing
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function IsSelected(listControl As ListControl) As Boolean
         Return Not listControl.SelectedIndex = -1
     End Function

@@ -5,7 +5,7 @@ Public Module Utils
     ''' <summary>
     ''' CodeBase is a URI. LocalPath turns it into a file-system directory.
     ''' </summary>
-    Private ReadOnly XLL_FILE_PATH = $"{New Uri(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)).LocalPath}/{Reflection.Assembly.GetExecutingAssembly.GetName().Name}-AddIn64.xll"
+    Private ReadOnly XLL_FILE_PATH = $"{IO.Path.GetDirectoryName(New Uri(Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath)}/{Reflection.Assembly.GetExecutingAssembly.GetName().Name}-AddIn64.xll"
     Private Const COLUMN_DELIMITER As String = ","
     Private Const ROW_DELIMITER As String = vbLf
     Private Const ESCAPE_CHARACTER As String = "\"

@@ -1,0 +1,52 @@
+''' <summary>
+''' Answers modal dialogs as a user would: a timer on the UI thread (it ticks inside ShowDialog's
+''' message loop) finds each form as it opens, records it, and acts on it with the answer queued
+''' for its type. A message box is recorded by its text and answered with OK unless told otherwise.
+''' </summary>
+Public Class Dialogs
+    Implements IDisposable
+    Private ReadOnly timer As New Timer With {.Interval = 50}
+    Private ReadOnly answers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly handled As New HashSet(Of Form)
+
+    ''' <summary>Each form seen, by its type name, and each message box by its message.</summary>
+    Public ReadOnly Property Seen As New List(Of String)
+
+    Public Sub New()
+        AddHandler timer.Tick, AddressOf Tick
+        timer.Start()
+    End Sub
+
+    Public Function Answer(Of T As Form)(action As Action(Of T)) As Dialogs
+        answers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(form) action(CType(form, T))))
+        Return Me
+    End Function
+
+    Private Sub Tick(sender As Object, e As EventArgs)
+        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not form.Visible OrElse handled.Contains(form) Then Continue For
+            handled.Add(form)
+            Dim answer = answers.FirstOrDefault(Function(a) a.Key.IsInstanceOfType(form))
+            If answer.Key IsNot Nothing Then
+                Seen.Add(form.GetType().Name)
+                answers.Remove(answer)
+                answer.Value.Invoke(form)
+            ElseIf form.GetType().Name = "MessageBoxForm" Then
+                Seen.Add(MessageText(form))
+                form.DialogResult = DialogResult.OK
+            Else
+                Seen.Add(form.GetType().Name)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Mono's message box keeps its message in a private field.</summary>
+    Private Shared Function MessageText(form As Form) As String
+        Dim field = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(field Is Nothing, form.Text, CStr(field.GetValue(form)))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timer.Dispose()
+    End Sub
+End Class

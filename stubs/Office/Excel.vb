@@ -118,10 +118,15 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>What the user does by selecting cells: the selection changes and SheetSelectionChange is raised.</summary>
         Friend Sub SelectRange(target As Range)
             _selection = target
+            Version += 1
             If EnableEvents Then RaiseEvent SheetSelectionChange(target.Worksheet, target)
         End Sub
 
+        ''' <summary>Counts the edits of cells and sheets, so the window knows when to redraw.</summary>
+        Friend Property Version As Integer
+
         Friend Sub OnSheetChange(target As Range)
+            Version += 1
             If EnableEvents Then RaiseEvent SheetChange(target.Worksheet, target)
         End Sub
 
@@ -431,6 +436,7 @@ Namespace Microsoft.Office.Interop.Excel
                 number += 1
             Loop
             Dim sheet = workbook.Wrap(workbook.Book.Worksheets.Add($"Sheet{number}", position))
+            workbook.Application.Version += 1
             workbook.ActiveSheet = sheet
             Return sheet
         End Function

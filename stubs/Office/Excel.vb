@@ -828,18 +828,20 @@ Namespace Microsoft.Office.Interop.Excel
                         r0 += rowStep : c0 += columnStep
                     Loop
                 Else
+                    ' Nothing is filled past the used cells, so the walk skips straight over them.
                     Dim used = Worksheet.Sheet.RangeUsed()
+                    Dim lastRow = If(used Is Nothing, 1, used.RangeAddress.LastAddress.RowNumber)
+                    Dim lastColumn = If(used Is Nothing, 1, used.RangeAddress.LastAddress.ColumnNumber)
                     Do
                         r0 += rowStep : c0 += columnStep
+                        If rowStep < 0 Then r0 = Math.Min(r0, lastRow)
+                        If columnStep < 0 Then c0 = Math.Min(c0, lastColumn)
                         If isFilled(r0, c0) OrElse Not inside(r0 + rowStep, c0 + columnStep) Then Exit Do
-                        ' Past the used cells nothing is filled: go straight to the sheet's edge.
-                        If used Is Nothing OrElse (rowStep > 0 AndAlso r0 > used.RangeAddress.LastAddress.RowNumber) OrElse (columnStep > 0 AndAlso c0 > used.RangeAddress.LastAddress.ColumnNumber) Then
+                        If (rowStep > 0 AndAlso r0 > lastRow) OrElse (columnStep > 0 AndAlso c0 > lastColumn) Then
                             If rowStep > 0 Then r0 = XLHelper.MaxRowNumber
                             If columnStep > 0 Then c0 = XLHelper.MaxColumnNumber
                             Exit Do
                         End If
-                        If rowStep < 0 AndAlso used IsNot Nothing AndAlso r0 > used.RangeAddress.LastAddress.RowNumber Then r0 = used.RangeAddress.LastAddress.RowNumber + 1
-                        If columnStep < 0 AndAlso used IsNot Nothing AndAlso c0 > used.RangeAddress.LastAddress.ColumnNumber Then c0 = used.RangeAddress.LastAddress.ColumnNumber + 1
                     Loop
                 End If
                 Return Wrap(Worksheet.Sheet.Cell(r0, c0))

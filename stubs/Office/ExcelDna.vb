@@ -11,7 +11,6 @@ Namespace ExcelDna.Integration
     <AttributeUsage(AttributeTargets.Parameter)>
     Public Class ExcelArgumentAttribute
         Inherits Attribute
-        Public Property Name As String
         Public Property Description As String
 
         Public Sub New(description As String)
@@ -20,12 +19,6 @@ Namespace ExcelDna.Integration
     End Class
 
     Public Enum ExcelError
-        ExcelErrorNull = 0
-        ExcelErrorDiv0 = 7
-        ExcelErrorValue = 15
-        ExcelErrorRef = 23
-        ExcelErrorName = 29
-        ExcelErrorNum = 36
         ExcelErrorNA = 42
     End Enum
 End Namespace

@@ -1,13 +1,14 @@
 ''' <summary>
 ''' Answers modal dialogs as a user would: a timer on the UI thread (it ticks inside ShowDialog's
 ''' message loop) finds each form as it opens, records it, and acts on it with the answer queued
-''' for its type. A message box is recorded by its text and answered with OK unless told otherwise.
+''' for its type. A message box is recorded by its text and answered with OK unless AnswerMessage says otherwise.
 ''' </summary>
 Public Class Dialogs
     Implements IDisposable
     Private ReadOnly timer As New Timer With {.Interval = 50}
     Private ReadOnly answers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly handled As New HashSet(Of Form)
+    Private ReadOnly messageAnswers As New Queue(Of DialogResult)
 
     ''' <summary>Each form seen, by its type name, and each message box by its message.</summary>
     Public ReadOnly Property Seen As New List(Of String)
@@ -22,6 +23,12 @@ Public Class Dialogs
         Return Me
     End Function
 
+    ''' <summary>The next message box is answered with this button instead of OK.</summary>
+    Public Function AnswerMessage(result As DialogResult) As Dialogs
+        messageAnswers.Enqueue(result)
+        Return Me
+    End Function
+
     Private Sub Tick(sender As Object, e As EventArgs)
         For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not form.Visible OrElse handled.Contains(form) Then Continue For
@@ -33,7 +40,7 @@ Public Class Dialogs
                 answer.Value.Invoke(form)
             ElseIf form.GetType().Name = "MessageBoxForm" Then
                 Seen.Add(MessageText(form))
-                form.DialogResult = DialogResult.OK
+                form.DialogResult = If(messageAnswers.Count > 0, messageAnswers.Dequeue(), DialogResult.OK)
             Else
                 Seen.Add(form.GetType().Name)
             End If

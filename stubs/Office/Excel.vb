@@ -936,11 +936,37 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        ''' <summary>Whole rows and columns are styled as rows and columns, not cell by cell.</summary>
         Friend Sub SetStyle(apply As Action(Of IXLStyle))
             For Each area In Areas
-                apply(area.Style)
+                Dim first = area.RangeAddress.FirstAddress
+                Dim last = area.RangeAddress.LastAddress
+                Dim allRows = first.RowNumber = 1 AndAlso last.RowNumber = XLHelper.MaxRowNumber
+                Dim allColumns = first.ColumnNumber = 1 AndAlso last.ColumnNumber = XLHelper.MaxColumnNumber
+                If allRows AndAlso allColumns Then
+                    apply(Worksheet.Sheet.Style)
+                ElseIf allRows Then
+                    apply(Worksheet.Sheet.Columns(first.ColumnNumber, last.ColumnNumber).Style)
+                ElseIf allColumns Then
+                    apply(Worksheet.Sheet.Rows(first.RowNumber, last.RowNumber).Style)
+                Else
+                    apply(area.Style)
+                End If
             Next
         End Sub
+
+        ''' <summary>The part of an area that holds anything, so whole rows and columns are not walked cell by cell.</summary>
+        Private Iterator Function UsedAreas() As IEnumerable(Of IXLRange)
+            Dim used = Worksheet.Sheet.RangeUsed(XLCellsUsedOptions.AllContents Or XLCellsUsedOptions.NormalFormats Or XLCellsUsedOptions.MergedRanges)
+            If used Is Nothing Then Return
+            For Each area In Areas
+                Dim top = Math.Max(area.RangeAddress.FirstAddress.RowNumber, used.RangeAddress.FirstAddress.RowNumber)
+                Dim left = Math.Max(area.RangeAddress.FirstAddress.ColumnNumber, used.RangeAddress.FirstAddress.ColumnNumber)
+                Dim bottom = Math.Min(area.RangeAddress.LastAddress.RowNumber, used.RangeAddress.LastAddress.RowNumber)
+                Dim right = Math.Min(area.RangeAddress.LastAddress.ColumnNumber, used.RangeAddress.LastAddress.ColumnNumber)
+                If top <= bottom AndAlso left <= right Then Yield Worksheet.Sheet.Range(top, left, bottom, right)
+            Next
+        End Function
 
         Friend ReadOnly Property FirstStyle As IXLStyle
             Get
@@ -1043,16 +1069,17 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Sub Clear()
             Worksheet.CheckNotProtected()
-            For Each area In Areas
+            For Each area In UsedAreas()
                 area.Clear(XLClearOptions.All)
             Next
         End Sub
 
         Public Sub ClearContents()
-            For Each cell In AllCells
+            Dim used = UsedAreas().ToList()
+            For Each cell In used.SelectMany(Function(area) area.Cells(False))
                 Worksheet.CheckEditable(cell)
             Next
-            For Each area In Areas
+            For Each area In used
                 area.Clear(XLClearOptions.Contents)
             Next
         End Sub

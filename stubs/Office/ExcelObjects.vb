@@ -226,7 +226,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>A link on the anchor cell: to SubAddress in this workbook when Address is empty, else to the file or URL.</summary>
         Public Function Add(Anchor As Object, Address As String, Optional SubAddress As Object = Nothing, Optional ScreenTip As Object = Nothing, Optional TextToDisplay As Object = Nothing) As Object
             Dim cell = CType(Anchor, Range).Areas(0).FirstCell()
-            Dim location = If(SubAddress Is Nothing, String.Empty, CStr(SubAddress))
+            Dim location = If(SubAddress Is Nothing, String.Empty, CStr(SubAddress).TrimStart("="c))
             Dim link As XLHyperlink
             If String.IsNullOrEmpty(Address) Then
                 link = New XLHyperlink(location)

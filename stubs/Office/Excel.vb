@@ -241,7 +241,11 @@ Namespace Microsoft.Office.Interop.Excel
         Public Function Open(Filename As String, Optional UpdateLinks As Object = Nothing, Optional [ReadOnly] As Object = Nothing) As Workbook
             Dim fullName = IO.Path.GetFullPath(Filename)
             Dim book As New XLWorkbook(fullName)
-            book.RecalculateAllFormulas()
+            Try
+                book.RecalculateAllFormulas()
+            Catch ex As NotImplementedException
+                ' References to other workbooks keep the values they were saved with.
+            End Try
             Return Opened(New Workbook(application, book, fullName, IO.Path.GetFileName(fullName)))
         End Function
 
@@ -364,31 +368,49 @@ Namespace Microsoft.Office.Interop.Excel
             End Using
         End Sub
 
-        Private Shared ReadOnly ExternalReference As New Text.RegularExpressions.Regex("'?([^'!=(),+\-*/&<>\s]*)\[([^\]]+)\]")
+        ''' <summary>
+        ''' The workbooks that formulas refer to. ClosedXML cannot parse Excel's
+        ''' "'C:\dir\[Book.xlsx]Sheet'!A1", so a formula keeps the reference as an xlsx file does,
+        ''' "[1]Sheet!A1" with 1 the link's number here.
+        ''' </summary>
+        Private ReadOnly links As New List(Of String)
+        Private Shared ReadOnly ExternalReference As New Text.RegularExpressions.Regex("'?([^'!=(),+\-*/&<>\[]*)\[([^\]]+)\]([^'!=(),+\-*/&<>]*)'?!")
+        Private Shared ReadOnly StoredReference As New Text.RegularExpressions.Regex("\[(\d+)\]([^'!=(),+\-*/&<>]*)!")
 
-        Private Iterator Function FormulaCells() As IEnumerable(Of IXLCell)
-            For Each sheet In Book.Worksheets
-                For Each cell In sheet.CellsUsed(Function(c) c.HasFormula)
-                    Yield cell
-                Next
-            Next
+        Friend Function StoredFormula(formula As String) As String
+            Return ExternalReference.Replace(formula, Function(m)
+                                                          Dim source = m.Groups(1).Value & m.Groups(2).Value
+                                                          If Not links.Contains(source) Then links.Add(source)
+                                                          Return $"[{links.IndexOf(source) + 1}]{m.Groups(3).Value}!"
+                                                      End Function)
+        End Function
+
+        Friend Function ShownFormula(formula As String) As String
+            Return StoredReference.Replace(formula, Function(m)
+                                                        Dim number = CInt(m.Groups(1).Value)
+                                                        If number > links.Count Then Return m.Value
+                                                        Dim source = links(number - 1)
+                                                        Dim folderEnd = source.LastIndexOfAny({"\"c, "/"c}) + 1
+                                                        Return $"'{source.Substring(0, folderEnd)}[{source.Substring(folderEnd)}]{m.Groups(2).Value}'!"
+                                                    End Function)
+        End Function
+
+        Private Function CellsLinkedTo(number As Integer) As List(Of IXLCell)
+            Return Book.Worksheets.SelectMany(Function(sheet) sheet.CellsUsed(Function(c) c.HasFormula AndAlso c.FormulaA1.Contains($"[{number}]"))).ToList()
         End Function
 
         ''' <summary>The workbooks that formulas refer to, or Nothing when there are none.</summary>
         Public Function LinkSources(Optional Type As Object = Nothing) As Object
-            Dim links = FormulaCells().SelectMany(Function(cell) ExternalReference.Matches(cell.FormulaA1).Cast(Of Text.RegularExpressions.Match)()).
-                Select(Function(m) m.Groups(1).Value & m.Groups(2).Value).Distinct().ToArray()
-            Return If(links.Length = 0, Nothing, links)
+            Dim used = links.Where(Function(source, index) CellsLinkedTo(index + 1).Any()).ToArray()
+            Return If(used.Length = 0, Nothing, used)
         End Function
 
-        ''' <summary>Replaces each formula that refers to the link with its value.</summary>
+        ''' <summary>Replaces each formula that refers to the link with its last value.</summary>
         Public Sub BreakLink(Name As String, Type As XlLinkType)
-            For Each cell In FormulaCells().ToList()
-                If ExternalReference.Matches(cell.FormulaA1).Cast(Of Text.RegularExpressions.Match)().Any(Function(m) m.Groups(1).Value & m.Groups(2).Value = Name) Then
-                    Dim value = cell.CachedValue
-                    cell.FormulaA1 = Nothing
-                    cell.Value = value
-                End If
+            For Each cell In CellsLinkedTo(links.IndexOf(Name) + 1)
+                Dim value = cell.CachedValue
+                cell.FormulaA1 = Nothing
+                cell.Value = value
             Next
         End Sub
 
@@ -855,8 +877,8 @@ Namespace Microsoft.Office.Interop.Excel
         ''' </summary>
         Public Property Value As Object
             Get
-                If First.RowCount() = 1 AndAlso First.ColumnCount() = 1 Then Return ToObject(First.FirstCell().Value)
-                Return ToArray(Function(cell) ToObject(cell.Value))
+                If First.RowCount() = 1 AndAlso First.ColumnCount() = 1 Then Return ToObject(ValueOf(First.FirstCell()))
+                Return ToArray(Function(cell) ToObject(ValueOf(cell)))
             End Get
             Set(value As Object)
                 Fill(value)
@@ -896,9 +918,29 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>The first cell's value as the grid shows it.</summary>
         Public ReadOnly Property Text As Object
             Get
-                Return First.FirstCell().GetFormattedString()
+                Return TextOf(First.FirstCell())
             End Get
         End Property
+
+        ''' <summary>
+        ''' ClosedXML cannot evaluate a reference to another workbook; Excel then shows the value it
+        ''' last read, and so does the stand-in.
+        ''' </summary>
+        Friend Shared Function ValueOf(cell As IXLCell) As XLCellValue
+            Try
+                Return cell.Value
+            Catch ex As Exception
+                Return cell.CachedValue
+            End Try
+        End Function
+
+        Friend Shared Function TextOf(cell As IXLCell) As String
+            Try
+                Return cell.GetFormattedString()
+            Catch ex As Exception
+                Return Convert.ToString(ToObject(cell.CachedValue), CultureInfo.InvariantCulture)
+            End Try
+        End Function
 
         ''' <summary>The A1 address, absolute unless asked otherwise, areas joined by commas.</summary>
         Public ReadOnly Property Address(Optional RowAbsolute As Object = True, Optional ColumnAbsolute As Object = True, Optional ReferenceStyle As XlReferenceStyle = XlReferenceStyle.xlA1, Optional External As Object = False) As String
@@ -1153,8 +1195,8 @@ Namespace Microsoft.Office.Interop.Excel
             End Select
         End Function
 
-        Private Shared Function FormulaOf(cell As IXLCell) As Object
-            If cell.HasFormula Then Return "=" & cell.FormulaA1
+        Private Function FormulaOf(cell As IXLCell) As Object
+            If cell.HasFormula Then Return "=" & Worksheet.Parent.ShownFormula(cell.FormulaA1)
             Dim value = ToObject(cell.Value)
             Return If(value Is Nothing, String.Empty, Convert.ToString(value, CultureInfo.InvariantCulture))
         End Function
@@ -1165,7 +1207,7 @@ Namespace Microsoft.Office.Interop.Excel
             If value Is Nothing OrElse TypeOf value Is DBNull Then
                 cell.Clear(XLClearOptions.Contents)
             ElseIf TypeOf value Is String AndAlso CStr(value).StartsWith("=") AndAlso CStr(value).Length > 1 Then
-                cell.FormulaA1 = CStr(value).Substring(1)
+                cell.FormulaA1 = Worksheet.Parent.StoredFormula(CStr(value).Substring(1))
             ElseIf TypeOf value Is String Then
                 Dim number As Double
                 If Double.TryParse(CStr(value), NumberStyles.Float, CultureInfo.InvariantCulture, number) Then

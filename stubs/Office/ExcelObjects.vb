@@ -210,7 +210,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property TextToDisplay As String
             Get
-                Return link.Cell.GetFormattedString()
+                Return Range.TextOf(link.Cell)
             End Get
         End Property
     End Class

@@ -135,7 +135,7 @@ Namespace Microsoft.Office.Interop.Excel
                     grid.Rows(r - 1).Visible = Not sheet.Sheet.Row(r).IsHidden
                     For c = 1 To columnCount
                         Dim cell = sheet.Sheet.Cell(r, c)
-                        If Not cell.IsEmpty() Then grid.Rows(r - 1).Cells(c - 1).Value = cell.GetFormattedString()
+                        If Not cell.IsEmpty() Then grid.Rows(r - 1).Cells(c - 1).Value = Range.TextOf(cell)
                     Next
                 Next
                 Dim selected = TryCast(excel.Selection, Excel.Range)

@@ -199,8 +199,11 @@ Namespace Microsoft.Office.Interop.Excel
             Return If(common.Count = 0, Nothing, New Range(Arg1.Worksheet, common))
         End Function
 
+        ''' <summary>Both ranges' areas; an area that another already holds is not added again, as Excel merges it.</summary>
         Public Function Union(Arg1 As Range, Arg2 As Range) As Range
-            Return New Range(Arg1.Worksheet, Arg1.Areas.Concat(Arg2.Areas))
+            Dim areas = Arg1.Areas.ToList()
+            areas.AddRange(Arg2.Areas.Where(Function(area) Not areas.Any(Function(held) held.Contains(area))))
+            Return New Range(Arg1.Worksheet, areas)
         End Function
 
         Public Sub Quit()
@@ -504,6 +507,8 @@ Namespace Microsoft.Office.Interop.Excel
                 End Select
             End Get
             Set(value As XlSheetVisibility)
+                ' As in Excel, hiding the active sheet makes a visible one active.
+                If value <> XlSheetVisibility.xlSheetVisible AndAlso Parent.ActiveSheet Is Me Then Parent.ActiveSheet = Nothing
                 Select Case value
                     Case XlSheetVisibility.xlSheetHidden : Sheet.Visibility = XLWorksheetVisibility.Hidden
                     Case XlSheetVisibility.xlSheetVeryHidden : Sheet.Visibility = XLWorksheetVisibility.VeryHidden
@@ -627,7 +632,12 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>A wrong password throws (ArgumentException), as Excel refuses it.</summary>
         Public Sub Unprotect(Optional Password As Object = Nothing)
-            If Sheet.IsProtected Then Sheet.Unprotect(If(TypeOf Password Is String, CStr(Password), Nothing))
+            If Not Sheet.IsProtected Then Return
+            If Not Sheet.Protection.IsPasswordProtected Then
+                Sheet.Protection.Unprotect()
+            Else
+                Sheet.Unprotect(If(TypeOf Password Is String, CStr(Password), Nothing))
+            End If
         End Sub
 
         Public Sub Delete()

@@ -198,13 +198,15 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Address As String
             Get
-                Return If(link.IsExternal, link.ExternalAddress.OriginalString, String.Empty)
+                Return If(link.IsExternal, link.ExternalAddress.OriginalString.Split("#"c)(0), String.Empty)
             End Get
         End Property
 
         Public ReadOnly Property SubAddress As String
             Get
-                Return If(link.IsExternal, String.Empty, link.InternalAddress)
+                If Not link.IsExternal Then Return link.InternalAddress
+                Dim parts = link.ExternalAddress.OriginalString.Split({"#"c}, 2)
+                Return If(parts.Length = 2, parts(1), String.Empty)
             End Get
         End Property
 

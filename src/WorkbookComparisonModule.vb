@@ -183,8 +183,9 @@ Module WorkbookComparisonModule
             ' position.
             Dim secondWorkbookRange = secondWorksheetSheet(firstCell.Address)
             ' Only cell values are compared. Formulas and formatting that give the same value
-            ' count as equal.
-            If (firstCell.Value <> secondWorkbookRange.Value) Then
+            ' count as equal. Compared as text, so a number against a word is a difference rather
+            ' than a failed conversion.
+            If (CStr(firstCell.Value) <> CStr(secondWorkbookRange.Value)) Then
                 cellDifferences.Add(New CellDifference() With
                                     {
                                         .FirstCell = firstCell,

@@ -9,10 +9,10 @@ Public Class WorkbookComparisonTests
         Me.fixture = fixture
     End Sub
 
-    ''' <summary>A copy of the sample with Sales!B3 changed and Notes renamed Memo, saved and closed.</summary>
+    ''' <summary>A copy of the sample with Sales!B3 a word instead of a number and Notes renamed Memo, saved and closed.</summary>
     Private Function SaveSecondWorkbook() As String
         Dim second = OpenSample(fixture.Excel, "Second.xlsx")
-        CType(second.Sheets("Sales"), Worksheet).Range("B3").Value = 9
+        CType(second.Sheets("Sales"), Worksheet).Range("B3").Value = "n/a"
         CType(second.Sheets("Notes"), Worksheet).Name = "Memo"
         second.Save()
         second.Close(False)
@@ -40,8 +40,8 @@ Public Class WorkbookComparisonTests
         Assert.Same(results, fixture.Excel.ActiveSheet)
         Assert.Equal($"First.xlsx ({first.Path})", Shown(results, "A1"))
         Assert.Equal($"Second.xlsx ({IO.Path.GetDirectoryName(secondPath)})", Shown(results, "E1"))
-        Assert.Equal({"Sales", "B3", "2.25", "", "Sales", "B3", "9"}, Row(results, 2))
-        Assert.Equal({"", "B5", "6.75", "", "", "B5", "13.5"}, Row(results, 3))
+        Assert.Equal({"Sales", "B3", "2.25", "", "Sales", "B3", "n/a"}, Row(results, 2))
+        Assert.Equal({"", "B5", "6.75", "", "", "B5", "4.5"}, Row(results, 3))
         Assert.Equal({"Notes", "", "", "", "Notes (SHEET MISSING)", "", ""}, Row(results, 4))
         Assert.Equal({"Archive", "", "", "", "Archive", "", ""}, Row(results, 5))
         Dim link = results.Hyperlinks.Cast(Of Hyperlink)().First()

@@ -276,7 +276,7 @@ Namespace Microsoft.Office.Interop.Excel
         Friend ReadOnly Book As XLWorkbook
         Private fullFileName As String
         Private ReadOnly sheetCache As New Dictionary(Of IXLWorksheet, Worksheet)
-        Private activeSheetName As String
+        Private activeXLSheet As IXLWorksheet
 
         Public ReadOnly Property Application As Application
         Public ReadOnly Property Name As String
@@ -331,14 +331,16 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Property ActiveSheet As Object
             Get
-                Dim sheet As IXLWorksheet = Nothing
-                If activeSheetName Is Nothing OrElse Not Book.Worksheets.TryGetWorksheet(activeSheetName, sheet) Then
-                    sheet = Book.Worksheets.FirstOrDefault(Function(s) s.Visibility = XLWorksheetVisibility.Visible)
+                Dim sheet = activeXLSheet
+                If sheet Is Nothing OrElse Not Book.Worksheets.Any(Function(s) s Is sheet) Then
+                    ' The tab the file was saved on, else the first visible one.
+                    Dim visible = Book.Worksheets.Where(Function(s) s.Visibility = XLWorksheetVisibility.Visible).OrderBy(Function(s) s.Position)
+                    sheet = If(visible.FirstOrDefault(Function(s) s.TabActive), visible.FirstOrDefault())
                 End If
                 Return If(sheet Is Nothing, Nothing, Wrap(sheet))
             End Get
             Friend Set(value As Object)
-                activeSheetName = CType(value, Worksheet)?.Name
+                activeXLSheet = CType(value, Worksheet)?.Sheet
             End Set
         End Property
 
@@ -346,13 +348,24 @@ Namespace Microsoft.Office.Interop.Excel
             Application.ActiveWorkbook = Me
         End Sub
 
+        ''' <summary>The file keeps which sheet was active, as Excel's files do.</summary>
+        Private Sub MarkActiveTab()
+            Dim active = CType(ActiveSheet, Worksheet)?.Sheet
+            For Each sheet In Book.Worksheets
+                sheet.TabActive = sheet Is active
+                sheet.TabSelected = sheet Is active
+            Next
+        End Sub
+
         Public Sub Save()
             If fullFileName Is Nothing Then Throw New InvalidOperationException($"{Name} has never been saved: use SaveAs")
+            MarkActiveTab()
             Book.Save(New SaveOptions With {.EvaluateFormulasBeforeSaving = True})
         End Sub
 
         Public Sub SaveAs(Filename As Object)
             fullFileName = IO.Path.GetFullPath(CStr(Filename))
+            MarkActiveTab()
             Book.SaveAs(fullFileName, New SaveOptions With {.EvaluateFormulasBeforeSaving = True})
             _Name = IO.Path.GetFileName(fullFileName)
         End Sub
@@ -366,6 +379,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>Saves a copy to another file; the workbook stays as it is.</summary>
         Public Sub SaveCopyAs(Filename As Object)
             Using stream As New IO.MemoryStream()
+                MarkActiveTab()
                 Book.SaveAs(stream, New SaveOptions With {.EvaluateFormulasBeforeSaving = True})
                 IO.File.WriteAllBytes(IO.Path.GetFullPath(CStr(Filename)), stream.ToArray())
             End Using
@@ -467,7 +481,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return workbook.Book.Worksheets.Select(Function(s) workbook.Wrap(s)).ToList().GetEnumerator()
+            Return workbook.Book.Worksheets.OrderBy(Function(s) s.Position).Select(Function(s) workbook.Wrap(s)).ToList().GetEnumerator()
         End Function
     End Class
 

@@ -391,14 +391,14 @@ Namespace Microsoft.Office.Interop.Excel
         ''' "[1]Sheet!A1" with 1 the link's number here.
         ''' </summary>
         Private ReadOnly links As New List(Of String)
-        Private Shared ReadOnly ExternalReference As New Text.RegularExpressions.Regex("'?([^'!=(),+\-*/&<>\[]*)\[([^\]]+)\]([^'!=(),+\-*/&<>]*)'?!")
+        Private Shared ReadOnly ExternalReference As New Text.RegularExpressions.Regex("'(?<path>[^'\[]*)\[(?<book>[^\]]+)\](?<sheet>[^']*)'!|(?<path>[^'!=(),+\-*/&<>\[\s]*)\[(?<book>[^\]]+)\](?<sheet>[^'!=(),+\-*/&<>\[\s]*)!")
         Private Shared ReadOnly StoredReference As New Text.RegularExpressions.Regex("\[(\d+)\]([^'!=(),+\-*/&<>]*)!")
 
         Friend Function StoredFormula(formula As String) As String
             Return ExternalReference.Replace(formula, Function(m)
-                                                          Dim source = m.Groups(1).Value & m.Groups(2).Value
+                                                          Dim source = m.Groups("path").Value & m.Groups("book").Value
                                                           If Not links.Contains(source) Then links.Add(source)
-                                                          Return $"[{links.IndexOf(source) + 1}]{m.Groups(3).Value}!"
+                                                          Return $"[{links.IndexOf(source) + 1}]{m.Groups("sheet").Value}!"
                                                       End Function)
         End Function
 

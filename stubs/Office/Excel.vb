@@ -953,7 +953,7 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Shared Function ValueOf(cell As IXLCell) As XLCellValue
             Try
                 Return cell.Value
-            Catch ex As Exception
+            Catch ex As NotImplementedException
                 Return cell.CachedValue
             End Try
         End Function
@@ -961,7 +961,7 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Shared Function TextOf(cell As IXLCell) As String
             Try
                 Return cell.GetFormattedString()
-            Catch ex As Exception
+            Catch ex As NotImplementedException
                 Return Convert.ToString(ToObject(cell.CachedValue), CultureInfo.InvariantCulture)
             End Try
         End Function

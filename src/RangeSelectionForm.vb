@@ -56,6 +56,8 @@ Public Class RangeSelectionForm
     Private Sub RangeSelectionForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         ' Stop list boxes monitoring selection changes
         CancelRangeSelection()
+        ' The form hidden for the selection travels in Tag and comes back once it ends.
+        CType(Tag, Form)?.Show()
     End Sub
 
     Private Sub CancelRangeSelection()

@@ -30,6 +30,8 @@ Public Class Dialogs
     End Function
 
     Private Sub Tick(sender As Object, e As EventArgs)
+        ' A form hidden and shown again is a new dialog for the user.
+        handled.RemoveWhere(Function(form) Not form.Visible)
         For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not form.Visible OrElse handled.Contains(form) Then Continue For
             handled.Add(form)
@@ -37,7 +39,9 @@ Public Class Dialogs
             If answer.Key IsNot Nothing Then
                 Seen.Add(form.GetType().Name)
                 answers.Remove(answer)
-                answer.Value.Invoke(form)
+                ' Run from the message loop, not inside Tick, so the dialogs it opens are answered too.
+                Dim answered = form
+                form.BeginInvoke(Sub() answer.Value.Invoke(answered))
             ElseIf form.GetType().Name = "MessageBoxForm" Then
                 Seen.Add(MessageText(form))
                 form.DialogResult = If(messageAnswers.Count > 0, messageAnswers.Dequeue(), DialogResult.OK)
@@ -52,6 +56,15 @@ Public Class Dialogs
         Dim field = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Return If(field Is Nothing, form.Text, CStr(field.GetValue(form)))
     End Function
+
+    ''' <summary>Lets the window and modeless forms run until the condition holds (ten seconds at most).</summary>
+    Public Shared Sub WaitUntil(condition As Func(Of Boolean))
+        Dim deadline = Date.Now.AddSeconds(10)
+        Do Until condition() OrElse Date.Now > deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Dispose()

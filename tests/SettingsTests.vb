@@ -12,6 +12,7 @@ Public Class SettingsTests
     Public Sub SettingsAreSavedAndAppliedAndHidingARibbonItemHidesIt()
         Dim ribbon = DalmeVex.Globals.Ribbons.Ribbon1
         Dim generalEnabled As Boolean = True
+        Users.SignIn(DalmeVex.SubscriptionId.LIGHT)
         Using dialogs As New Dialogs
             dialogs.Answer(Of DalmeVex.SettingsForm)(
                 Sub(form)
@@ -31,7 +32,7 @@ Public Class SettingsTests
             Assert.Equal(DalmeVex.DistanceUnit.MILE, settings.MapSettings.DistanceUnit)
             Assert.Equal(DalmeVex.TargetSheet.ALL_SHEETS, settings.CleanerSettings.TargetSheet)
             Assert.False(ribbon.MagicWandButton.Visible)
-            ' General settings are for paid users only.
+            ' General settings are for paid users only; this one is on LIGHT.
             Assert.False(generalEnabled)
 
             ' Saved to settings.json and read back at the next start.

@@ -1,14 +1,13 @@
 ' Stand-in for Office's part in loading the add-in: starts the Excel stand-in with the workbooks
 ' named on the command line (a new one when none), loads DalmeVex.dll as VSTO does (its add-in
-' class found by StartupObjectAttribute, DalmeVex.dll.config as its configuration), raises Startup
-' when it is loaded and Shutdown when the window closes.
+' class found by StartupObjectAttribute; its configuration, Host.exe.config, is src/app.config),
+' raises Startup when it is loaded and Shutdown when the window closes.
 Imports System.Windows.Forms
 Imports Microsoft.Office.Interop.Excel
 
 Module Program
     Sub Main(args As String())
         Dim addInPath = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DalmeVex.dll")
-        AppDomain.CurrentDomain.SetData("APP_CONFIG_FILE", addInPath & ".config")
         Dim excel As New Microsoft.Office.Interop.Excel.Application
         For Each workbookPath In args
             excel.Workbooks.Open(workbookPath)

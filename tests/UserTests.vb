@@ -31,6 +31,8 @@ Public Class UserTests
             Dim user = db.Users.Single(Function(u) u.Email = email)
             Assert.Equal(DalmeVex.SubscriptionId.LIGHT, CType(user.SubscriptionId, DalmeVex.SubscriptionId))
             Assert.Equal(DalmeVex.Utils.Hash(PASSWORD), user.Password)
+            Assert.Equal({"Ada", "Lovelace", "Engines", "1"}, {user.FirstName, user.LastName, user.Company, CStr(user.ActivationCount)})
+            Assert.Matches("^\S+ \+\d+ 5550100$", user.Country & " " & user.MobilePhone)
             Assert.Equal({DalmeVex.MachineInformation.MachineId}, db.UserMachines.Where(Function(m) m.UserId = user.Id).Select(Function(m) m.MachineId).ToArray())
         End Using
         Assert.Equal(email, DalmeVex.UserService.GetInstance().UserInfo.Email)
@@ -199,5 +201,21 @@ Public Class UserTests
         End Using
         Assert.Null(DalmeVex.UserService.GetInstance().UserInfo)
         Assert.False(IO.File.Exists(UserFile))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationsAreReadFromTheDatabaseAndFallBackToTheDefaultWhenItFails()
+        Using db = Database()
+            db.Configurations.Add(New DalmeVex.Configuration With {.Name = "TestInterval", .Value = "7"})
+            db.SaveChanges()
+        End Using
+        Assert.Equal("7", DalmeVex.Utils.GetConfigurationOrDefault("TestInterval", 3))
+        Assert.Equal(3, DalmeVex.Utils.GetConfigurationOrDefault("Missing", 3))
+        AsRoot("RENAME TABLE Configurations TO Configurations_away")
+        Try
+            Assert.Equal(3, DalmeVex.Utils.GetConfigurationOrDefault("TestInterval", 3))
+        Finally
+            AsRoot("RENAME TABLE Configurations_away TO Configurations")
+        End Try
     End Sub
 End Class

@@ -14,7 +14,7 @@ Imports Newtonsoft.Json
 ''' chosen by GetInputsWithOutputCell.
 ''' </summary>
 Public Module AICompletionModule
-    Private Const OPEN_AI_COMPLETIONS_URL As String = "https://api.openai.com/v1/completions"
+    Private ReadOnly OPEN_AI_COMPLETIONS_URL As String = My.Settings.OpenAICompletionsUrl
     Public Const NO_RESULTS_MESSAGE As String = "No results"
     Public Const CODE_COMPLETIONS_MODULE_NAME As String = "CodeCompletions"
     Private Const INPUT_PLACEHOLDER As String = "[]"

@@ -12,7 +12,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 ''' </summary>
 Module BLSModule
 
-    Private Const BLS_REQUEST_URL As String = "https://api.bls.gov/publicAPI/v2/timeseries/data/"
+    Private ReadOnly BLS_REQUEST_URL As String = My.Settings.BLSTimeSeriesUrl
     Public Const MONTH_YEAR_FORMAT As String = "MM/yyyy"
 
     Public Sub BLS()

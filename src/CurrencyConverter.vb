@@ -65,7 +65,7 @@ Public Module CurrencyConverterModule
 
     Private Function DownloadExchangeRates() As ExchangeRates
 
-        Dim exchangeRatesRequest As HttpWebRequest = WebRequest.Create("https://www.floatrates.com/daily/usd.xml")
+        Dim exchangeRatesRequest As HttpWebRequest = WebRequest.Create(My.Settings.FloatRatesUsdUrl)
         exchangeRatesRequest.Method = "GET"
 
         Try

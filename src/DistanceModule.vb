@@ -9,7 +9,7 @@ Module DistanceModule
     ''' <summary>
     ''' Built once when the module loads; each lookup replaces the placeholder with the address.
     ''' </summary>
-    Private ReadOnly GEOLOCATION_URL_TEMPLATE As String = $"https://maps.googleapis.com/maps/api/geocode/json?key={Decrypt(GOOGLE_MAPS_API_KEY)}&address={ADDRESS_PLACEHOLDER}"
+    Private ReadOnly GEOLOCATION_URL_TEMPLATE As String = $"{My.Settings.GoogleGeocodingUrl}?key={Decrypt(GOOGLE_MAPS_API_KEY)}&address={ADDRESS_PLACEHOLDER}"
 
     Sub CalculateDistance()
         Dim settings As MapSettings = MainSettings.MapSettings

@@ -11,7 +11,7 @@ Module MapModule
     Private Const ERROR_HEADER_NAME As String = "X-Staticmap-API-Warning"
 
     Private Const SIZE_PLACEHOLDER As String = "<SIZE>"
-    Private ReadOnly MARKERS_URL_TEMPLATE As String = $"https://maps.googleapis.com/maps/api/staticmap?key={Decrypt(GOOGLE_MAPS_API_KEY)}&size={SIZE_PLACEHOLDER}"
+    Private ReadOnly MARKERS_URL_TEMPLATE As String = $"{My.Settings.GoogleStaticMapUrl}?key={Decrypt(GOOGLE_MAPS_API_KEY)}&size={SIZE_PLACEHOLDER}"
     Private Const START_MARKER_LABEL As String = "S"
 
     Sub CreateMap()

@@ -20,7 +20,7 @@ Module OCRModule
         Dim username As String = Decrypt(OCR_USERNAME_KEY)
         Dim licenseCode As String = Decrypt(OCR_LICENSE_CODE)
 
-        Dim request As HttpWebRequest = CType(WebRequest.Create("http://www.ocrwebservice.com/restservices/processDocument?language=english&gettext=true&outputformat=xlsx"), HttpWebRequest)
+        Dim request As HttpWebRequest = CType(WebRequest.Create(My.Settings.OCRServiceUrl), HttpWebRequest)
         request.Method = "POST"
         request.Headers.Add(HttpRequestHeader.Authorization, $"Basic {Convert.ToBase64String(Encoding.Default.GetBytes($"{username}:{licenseCode}"))}")
         Try

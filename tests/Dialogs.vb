@@ -9,6 +9,7 @@ Public Class Dialogs
     Private ReadOnly answers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly handled As New HashSet(Of Form)
     Private ReadOnly messageAnswers As New Queue(Of DialogResult)
+    Private ReadOnly files As New Queue(Of String)
 
     ''' <summary>Each form seen, by its type name, and each message box by its message.</summary>
     Public ReadOnly Property Seen As New List(Of String)
@@ -29,6 +30,21 @@ Public Class Dialogs
         Return Me
     End Function
 
+    ''' <summary>The next file dialog gets this file name typed in and Open (or Save) clicked.</summary>
+    Public Function AnswerFile(path As String) As Dialogs
+        files.Enqueue(path)
+        Return Me
+    End Function
+
+    Private Shared Iterator Function AllControls(parent As Control) As IEnumerable(Of Control)
+        For Each child As Control In parent.Controls
+            Yield child
+            For Each grandChild In AllControls(child)
+                Yield grandChild
+            Next
+        Next
+    End Function
+
     Private Sub Tick(sender As Object, e As EventArgs)
         ' A form hidden and shown again is a new dialog for the user.
         handled.RemoveWhere(Function(form) Not form.Visible)
@@ -42,6 +58,20 @@ Public Class Dialogs
                 ' Run from the message loop, not inside Tick, so the dialogs it opens are answered too.
                 Dim answered = form
                 form.BeginInvoke(Sub() answer.Value.Invoke(answered))
+            ElseIf form.GetType().Name = "DialogForm" AndAlso files.Count > 0 Then
+                ' Mono's file dialog: its file name box and its Open or Save button, once it has them.
+                Dim fileName = AllControls(form).OfType(Of ComboBox)().FirstOrDefault(Function(box) box.DropDownStyle = ComboBoxStyle.DropDown)
+                Dim accept = AllControls(form).OfType(Of Button)().FirstOrDefault(Function(button) button.Text.Replace("&", "") = "Open" OrElse button.Text.Replace("&", "") = "Save")
+                If fileName Is Nothing OrElse accept Is Nothing Then
+                    handled.Remove(form)
+                    Continue For
+                End If
+                Seen.Add(form.Text)
+                Dim path = files.Dequeue()
+                form.BeginInvoke(Sub()
+                                     fileName.Text = path
+                                     accept.PerformClick()
+                                 End Sub)
             ElseIf form.GetType().Name = "MessageBoxForm" Then
                 Seen.Add(MessageText(form))
                 form.DialogResult = If(messageAnswers.Count > 0, messageAnswers.Dequeue(), DialogResult.OK)

@@ -199,10 +199,29 @@ Namespace Microsoft.Office.Interop.Excel
             Return If(common.Count = 0, Nothing, New Range(Arg1.Worksheet, common))
         End Function
 
-        ''' <summary>Both ranges' areas; an area that another already holds is not added again, as Excel merges it.</summary>
+        ''' <summary>
+        ''' Both ranges' areas, merged as Excel merges them: an area another holds is dropped, and two
+        ''' areas that together make a rectangle become one (B1 and B2 give B1:B2).
+        ''' </summary>
         Public Function Union(Arg1 As Range, Arg2 As Range) As Range
             Dim areas = Arg1.Areas.ToList()
-            areas.AddRange(Arg2.Areas.Where(Function(area) Not areas.Any(Function(held) held.Contains(area))))
+            For Each added In Arg2.Areas.Where(Function(area) Not areas.Any(Function(held) held.Contains(area)))
+                Dim a = added.RangeAddress
+                Dim neighbour = areas.FirstOrDefault(Function(held)
+                                                         Dim h = held.RangeAddress
+                                                         Dim sameColumns = h.FirstAddress.ColumnNumber = a.FirstAddress.ColumnNumber AndAlso h.LastAddress.ColumnNumber = a.LastAddress.ColumnNumber
+                                                         Dim sameRows = h.FirstAddress.RowNumber = a.FirstAddress.RowNumber AndAlso h.LastAddress.RowNumber = a.LastAddress.RowNumber
+                                                         Return (sameColumns AndAlso (h.LastAddress.RowNumber + 1 = a.FirstAddress.RowNumber OrElse a.LastAddress.RowNumber + 1 = h.FirstAddress.RowNumber)) OrElse
+                                                                (sameRows AndAlso (h.LastAddress.ColumnNumber + 1 = a.FirstAddress.ColumnNumber OrElse a.LastAddress.ColumnNumber + 1 = h.FirstAddress.ColumnNumber))
+                                                     End Function)
+                If neighbour Is Nothing Then
+                    areas.Add(added)
+                Else
+                    Dim h = neighbour.RangeAddress
+                    areas(areas.IndexOf(neighbour)) = Arg1.Worksheet.Sheet.Range(Math.Min(h.FirstAddress.RowNumber, a.FirstAddress.RowNumber), Math.Min(h.FirstAddress.ColumnNumber, a.FirstAddress.ColumnNumber),
+                                                                                 Math.Max(h.LastAddress.RowNumber, a.LastAddress.RowNumber), Math.Max(h.LastAddress.ColumnNumber, a.LastAddress.ColumnNumber))
+                End If
+            Next
             Return New Range(Arg1.Worksheet, areas)
         End Function
 

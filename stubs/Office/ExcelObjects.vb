@@ -361,7 +361,20 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>A picture from a file at Left/Top (the units of Range.Left and Range.Top); -1 keeps its size.</summary>
         Public Function AddPicture(Filename As String, LinkToFile As MsoTriState, SaveWithDocument As MsoTriState, Left As Single, Top As Single, Width As Single, Height As Single) As Shape
-            Dim picture = sheet.Sheet.AddPicture(Filename).MoveTo(CInt(Left), CInt(Top * 4 / 3))
+            ' Anchored at the cell that holds the point Left/Top, as Excel anchors it.
+            Dim row = 1
+            Dim rowTop = 0.0
+            Do While rowTop + sheet.Sheet.Row(row).Height <= Top
+                rowTop += sheet.Sheet.Row(row).Height
+                row += 1
+            Loop
+            Dim column = 1
+            Dim columnLeft = 0.0
+            Do While columnLeft + sheet.Range(sheet.Sheet.Cell(1, column).Address.ToStringRelative()).Width <= Left
+                columnLeft += sheet.Range(sheet.Sheet.Cell(1, column).Address.ToStringRelative()).Width
+                column += 1
+            Loop
+            Dim picture = sheet.Sheet.AddPicture(Filename).MoveTo(sheet.Sheet.Cell(row, column), CInt(Left - columnLeft), CInt((Top - rowTop) * 4 / 3))
             If Width > 0 AndAlso Height > 0 Then picture.WithSize(CInt(Width), CInt(Height))
             Return ToShape(picture)
         End Function

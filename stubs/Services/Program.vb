@@ -29,7 +29,7 @@ Module Program
             Console.Error.WriteLine($"Cannot listen on {BASE_URL}: {ex.Message}")
             Return 1
         End Try
-        Console.WriteLine($"Listening on {BASE_URL}, data in {DataDir}")
+        Log($"Listening on {BASE_URL}, data in {DataDir}")
         Do
             Threading.ThreadPool.QueueUserWorkItem(AddressOf Handle, listener.GetContext())
         Loop
@@ -42,7 +42,7 @@ Module Program
             Dim q = req.RawUrl.IndexOf("?"c)
             Dim urlPath = Uri.UnescapeDataString(If(q >= 0, req.RawUrl.Substring(0, q), req.RawUrl))
             Dim query = HttpUtility.ParseQueryString(If(q >= 0, req.RawUrl.Substring(q + 1), ""))
-            Console.WriteLine($"{req.HttpMethod} {req.RawUrl}")
+            Log($"{req.HttpMethod} {req.RawUrl}")
             Select Case req.HttpMethod.ToUpperInvariant() & " " & urlPath
                 Case "POST /v1/completions" : Completions(req, res)
                 Case "GET /maps/api/geocode/json" : Geocode(query, res)
@@ -58,7 +58,7 @@ Module Program
                     End If
             End Select
         Catch ex As Exception
-            Console.Error.WriteLine(ex)
+            Log(ex.ToString())
             Try
                 SendText(res, 500, "text/plain", ex.Message)
             Catch
@@ -67,6 +67,14 @@ Module Program
     End Sub
 
     ' ---- helpers ----
+
+    ''' <summary>Logging never fails a request, even when standard output is gone.</summary>
+    Sub Log(line As String)
+        Try
+            Console.WriteLine(line)
+        Catch
+        End Try
+    End Sub
 
     Sub Send(res As HttpListenerResponse, status As Integer, contentType As String, body As Byte())
         res.StatusCode = status
@@ -123,11 +131,7 @@ Module Program
                 {"type", "invalid_request_error"}}}})
             Return
         End If
-        SendJson(res, 200, New JObject From {
-            {"id", "cmpl-" & Guid.NewGuid().ToString("N")},
-            {"object", "text_completion"},
-            {"created", CLng((DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalSeconds)},
-            {"model", If(CStr(body("model")), "")},
+        SendJson(res, 200, New JObject From {{"object", "text_completion"}, {"model", If(CStr(body("model")), "")},
             {"choices", New JArray(New JObject From {{"text", Complete(CStr(prompt))}, {"index", 0}, {"finish_reason", "stop"}})}})
     End Sub
 
@@ -338,9 +342,9 @@ Module Program
                     data.Add(New JObject From {{"year", row(1)}, {"period", row(2)}, {"periodName", row(3)}, {"value", row(4)},
                                                {"footnotes", New JArray(New JObject())}})
                 Next
-                For year = startYear To endYear
-                    Dim y = year
-                    If Not known.Any(Function(k) CInt(k(1)) = y) Then messages.Add($"No Data Available for Series {id} Year: {y}")
+                Dim years = known.Select(Function(k) CInt(k(1))).ToList()
+                For y = startYear To endYear
+                    If Not years.Contains(y) Then messages.Add($"No Data Available for Series {id} Year: {y}")
                 Next
             End If
             series.Add(New JObject From {{"seriesID", id}, {"data", data}})
@@ -353,31 +357,26 @@ Module Program
 
     Sub Rates(res As HttpListenerResponse)
         Dim published = DateTime.UtcNow.ToString("R", Inv)
-        Dim channel = <channel>
-                          <title>XML Daily Foreign Exchange Rates for U.S. Dollar (USD)</title>
-                          <link><%= BASE_URL %>daily/usd.xml</link>
-                          <description>XML file with daily exchange rates for U.S. Dollar (USD) (stand-in).</description>
-                          <language>en</language>
-                          <baseCurrency>USD</baseCurrency>
-                          <pubDate><%= published %></pubDate>
-                          <lastBuildDate><%= published %></lastBuildDate>
-                          <%= From row In ReadTable("rates.csv") Where row(0).ToUpperInvariant() <> "USD"
-                              Let code = row(0).ToUpperInvariant(), rate = Decimal.Parse(row(2), Inv)
-                              Let inverse = Math.Round(1D / rate, 10).ToString(Inv)
-                              Select <item>
-                                         <title>1 USD = <%= rate.ToString(Inv) %><%= " " & code %></title>
-                                         <link><%= BASE_URL %>daily/usd.xml#<%= code %></link>
-                                         <description>1 U.S. Dollar = <%= rate.ToString(Inv) & " " & row(1) %></description>
-                                         <pubDate><%= published %></pubDate>
-                                         <baseCurrency>USD</baseCurrency>
-                                         <baseName>U.S. Dollar</baseName>
-                                         <targetCurrency><%= code %></targetCurrency>
-                                         <targetName><%= row(1) %></targetName>
-                                         <exchangeRate><%= rate.ToString(Inv) %></exchangeRate>
-                                         <inverseRate><%= inverse %></inverseRate>
-                                         <inverseDescription>1 <%= row(1) %> = <%= inverse %> U.S. Dollar</inverseDescription>
-                                     </item> %>
-                      </channel>
+        Dim channel =
+<channel>
+    <title>XML Daily Foreign Exchange Rates for U.S. Dollar (USD)</title>
+    <link><%= BASE_URL %>daily/usd.xml</link>
+    <baseCurrency>USD</baseCurrency>
+    <pubDate><%= published %></pubDate>
+    <%= From row In ReadTable("rates.csv") Where row(0).ToUpperInvariant() <> "USD"
+        Let rate = Decimal.Parse(row(2), Inv)
+        Select
+        <item>
+            <title>1 USD = <%= rate.ToString(Inv) & " " & row(0).ToUpperInvariant() %></title>
+            <pubDate><%= published %></pubDate>
+            <baseCurrency>USD</baseCurrency>
+            <baseName>U.S. Dollar</baseName>
+            <targetCurrency><%= row(0).ToUpperInvariant() %></targetCurrency>
+            <targetName><%= row(1) %></targetName>
+            <exchangeRate><%= rate.ToString(Inv) %></exchangeRate>
+            <inverseRate><%= Math.Round(1D / rate, 10).ToString(Inv) %></inverseRate>
+        </item> %>
+</channel>
         SendText(res, 200, "text/xml", "<?xml version=""1.0"" encoding=""utf-8""?>" & vbLf & channel.ToString())
     End Sub
 
@@ -395,8 +394,11 @@ Module Program
             Return
         End If
         Dim document = ReadBytes(req)
-        If document.Length = 0 OrElse Encoding.ASCII.GetString(document, 0, Math.Min(4, document.Length)) = "%PDF" Then
-            SendJson(res, 400, New JObject From {{"ErrorMessage", If(document.Length = 0, "No document was posted.", "Only images can be read here, not PDF documents.")}})
+        ' Only image files go to tesseract (a text file would be read as a list of image paths).
+        Dim head = Encoding.GetEncoding(28591).GetString(document, 0, Math.Min(4, document.Length))
+        If Not Regex.IsMatch(head, "^(\x89PNG|\xFF\xD8|GIF8|II\*\x00|MM\x00\*|BM|P[1-6]|RIFF)") Then
+            SendJson(res, 400, New JObject From {{"ErrorMessage", If(document.Length = 0, "No document was posted.",
+                "Only images (PNG, JPEG, GIF, TIFF, BMP, PNM, WebP) can be read here, not PDF or other documents.")}})
             Return
         End If
 
@@ -434,7 +436,7 @@ Module Program
         End Using
         Dim answer As New JObject From {{"ErrorMessage", ""}, {"ProcessedPages", 1}, {"OutputFileUrl", $"{BASE_URL}files/ocr/{fileName}"}}
         If String.Equals(query("gettext"), "true", StringComparison.OrdinalIgnoreCase) Then
-            answer("OCRText") = New JArray(New JArray(String.Join(vbCrLf, lines)))
+            answer("OCRText") = New JArray(New Object() {New JArray(String.Join(vbCrLf, lines))})
         End If
         SendJson(res, 200, answer)
     End Sub

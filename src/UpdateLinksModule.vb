@@ -68,7 +68,8 @@ Module UpdateLinksModule
         Dim fileDir As String = Path.GetDirectoryName(filePath)
         ' GetExtension on "Book.xlsx!Sheet1!A1" yields ".xlsx!Sheet1!A1", so the extension is
         ' sought again, followed by "!", in the name without its folder.
-        Dim fileName As String = filePath.Replace(fileDir, String.Empty)
+        ' A path without a folder has nothing to remove (Replace refuses an empty string).
+        Dim fileName As String = If(String.IsNullOrEmpty(fileDir), filePath, filePath.Replace(fileDir, String.Empty))
         Return fileName.Contains($"{excelExtension}!")
     End Function
 End Module

@@ -6,6 +6,8 @@ Imports <xmlns:wps="http://schemas.microsoft.com/office/word/2010/wordprocessing
 Imports <xmlns:wp="http://schemas.openxmlformats.org/drawingml/2006/wordprocessingDrawing">
 Imports <xmlns:a="http://schemas.openxmlformats.org/drawingml/2006/main">
 Imports <xmlns:v="urn:schemas-microsoft-com:vml">
+Imports <xmlns:p="http://schemas.openxmlformats.org/presentationml/2006/main">
+Imports <xmlns:r="http://schemas.openxmlformats.org/officeDocument/2006/relationships">
 
 <Collection("AddIn")>
 Public Class LinkUpdateTests
@@ -91,5 +93,52 @@ Public Class LinkUpdateTests
         Next
         Assert.False(DalmeVex.UpdateLinksModule.IsExcelSource("C:\Data\Notes.docx"))
         Assert.False(DalmeVex.UpdateLinksModule.IsExcelSource("/data/Book.xlsx.bak"))
+    End Sub
+
+    Private Const OLE_LINK = "http://schemas.openxmlformats.org/officeDocument/2006/relationships/oleObject"
+
+    ''' <summary>A slide with objects linked to a range of an Excel file, to a whole macro workbook and to a Word file.</summary>
+    Private Shared Function Presentation(folder As String) As String
+        Dim linked = Function(id As String, progId As String) _
+            <p:graphicFrame><p:nvGraphicFramePr><p:cNvPr id="2" name=<%= id %>/><p:cNvGraphicFramePr/><p:nvPr/></p:nvGraphicFramePr><p:xfrm/>
+                <a:graphic><a:graphicData uri="http://schemas.openxmlformats.org/presentationml/2006/ole"><p:oleObj r:id=<%= id %> progId=<%= progId %>><p:link updateAutomatic="1"/></p:oleObj></a:graphicData></a:graphic>
+            </p:graphicFrame>
+        Dim slide = <p:sld><p:cSld><p:spTree><p:nvGrpSpPr><p:cNvPr id="1" name=""/><p:cNvGrpSpPr/><p:nvPr/></p:nvGrpSpPr><p:grpSpPr/>
+                        <%= linked("rIdOle1", "Excel.Sheet.12") %><%= linked("rIdOle2", "Excel.SheetMacroEnabled.12") %><%= linked("rIdOle3", "Word.Document.12") %>
+                    </p:spTree></p:cSld></p:sld>
+        Dim path = IO.Path.Combine(folder, "Deck.pptx")
+        Using package = PresentationDocument.Create(path, DocumentFormat.OpenXml.PresentationDocumentType.Presentation)
+            Dim main = package.AddPresentationPart()
+            Dim slidePart = main.AddNewPart(Of SlidePart)("rIdSlide1")
+            Using stream As New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(slide.ToString()))
+                slidePart.FeedData(stream)
+            End Using
+            slidePart.AddExternalRelationship(OLE_LINK, New Uri("file:///C:\Data\Old.xlsx!Sheet1!R1C1:R3C3", UriKind.RelativeOrAbsolute), "rIdOle1")
+            slidePart.AddExternalRelationship(OLE_LINK, New Uri("file:///data/Budget.xlsm", UriKind.RelativeOrAbsolute), "rIdOle2")
+            slidePart.AddExternalRelationship(OLE_LINK, New Uri("file:///C:\Data\Notes.docx", UriKind.RelativeOrAbsolute), "rIdOle3")
+            Dim deck = <p:presentation><p:sldIdLst><p:sldId id="256" r:id="rIdSlide1"/></p:sldIdLst></p:presentation>
+            Using stream As New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(deck.ToString()))
+                main.FeedData(stream)
+            End Using
+        End Using
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub PowerPointLinksToExcelFilesPointAtThisWorkbookKeepingTheirRange()
+        Dim workbook = OpenSample(fixture.Excel)
+        Dim deck = Presentation(workbook.Path)
+        Using dialogs As New Dialogs
+            dialogs.AnswerFile(deck)
+            DalmeVex.PowerPointUpdateModule.UpdatePowerPointLinks()
+            Assert.Contains("Power Point update finished", dialogs.Seen)
+        End Using
+        Using package = PresentationDocument.Open(deck, False)
+            Dim targets = package.PresentationPart.SlideParts.Single().ExternalRelationships.ToDictionary(Function(link) link.Id, Function(link) Uri.UnescapeDataString(link.Uri.OriginalString))
+            Assert.Equal($"file://{workbook.Path}/{workbook.Name}!Sheet1!R1C1:R3C3", targets("rIdOle1"))
+            Assert.Equal($"file://{workbook.Path}/{workbook.Name}", targets("rIdOle2"))
+            Assert.EndsWith("Notes.docx", targets("rIdOle3"))
+        End Using
+        workbook.Close(False)
     End Sub
 End Class

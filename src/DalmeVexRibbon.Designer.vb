@@ -382,6 +382,7 @@ Partial Class DalmeVexRibbon
         Me.LinkWorkbookMenu.Items.Add(Me.UpdatePowerPointLinksButton)
         Me.LinkWorkbookMenu.Label = "Link Workbook"
         Me.LinkWorkbookMenu.Name = "LinkWorkbookMenu"
+        Me.LinkWorkbookMenu.Tag = "LINK_WORKBOOK"
         Me.LinkWorkbookMenu.ShowImage = True
         '
         'UpdateWordLinksButton

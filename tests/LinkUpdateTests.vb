@@ -62,9 +62,11 @@ Public Class LinkUpdateTests
     Public Sub WordLinksToExcelFilesPointAtThisWorkbookAndOtherLinksStay()
         Dim workbook = OpenSample(fixture.Excel)
         Dim report = WordReport(workbook.Path)
+        ' A free user's first click of the menu's button runs it.
+        Users.SignIn(DalmeVex.SubscriptionId.LIGHT)
         Using dialogs As New Dialogs
             dialogs.AnswerFile(report)
-            DalmeVex.WordUpdateModule.UpdateWordLinks()
+            DalmeVex.Globals.Ribbons.Ribbon1.UpdateWordLinksButton.PerformClick()
             Assert.Contains("Word update finished", dialogs.Seen)
         End Using
         Dim xml = MainXml(report)

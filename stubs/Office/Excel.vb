@@ -508,6 +508,8 @@ Namespace Microsoft.Office.Interop.Excel
         Friend ReadOnly Sheet As IXLWorksheet
         ''' <summary>Form buttons; ClosedXML keeps no shapes but pictures, so the stand-in keeps them.</summary>
         Friend ReadOnly ButtonList As New List(Of Button)
+        ''' <summary>The formulas of cells whose value a worksheet function of an add-in gave, by address.</summary>
+        Friend ReadOnly UdfFormulas As New Dictionary(Of String, String)
 
         Public ReadOnly Property Parent As Workbook
 
@@ -951,7 +953,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>True when every cell holds a formula, False when none does, DBNull when some do.</summary>
         Public ReadOnly Property HasFormula As Object
             Get
-                Dim withFormula = AllCells.Count(Function(cell) cell.HasFormula)
+                Dim withFormula = AllCells.Count(Function(cell) cell.HasFormula OrElse Worksheet.UdfFormulas.ContainsKey(cell.Address.ToStringRelative()))
                 If withFormula = 0 Then Return False
                 If withFormula = Count Then Return True
                 Return DBNull.Value
@@ -1239,16 +1241,54 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Private Function FormulaOf(cell As IXLCell) As Object
+            Dim udf As String = Nothing
+            If Worksheet.UdfFormulas.TryGetValue(cell.Address.ToStringRelative(), udf) Then Return "=" & udf
             If cell.HasFormula Then Return "=" & Worksheet.Parent.ShownFormula(cell.FormulaA1)
             Dim value = ToObject(cell.Value)
             Return If(value Is Nothing, String.Empty, Convert.ToString(value, CultureInfo.InvariantCulture))
         End Function
 
+        ''' <summary>
+        ''' A formula whose function is a registered worksheet function (=AI(...), =EXCH(...)): ClosedXML
+        ''' cannot call it, so the stand-in evaluates its arguments, calls the method and keeps the
+        ''' result as the cell's value, the formula beside it. Nothing for any other formula.
+        ''' </summary>
+        Private Function CallUdf(cell As IXLCell, formula As String) As Boolean
+            Dim invocation = Global.System.Text.RegularExpressions.Regex.Match(formula, "^\s*([A-Za-z_][\w.]*)\s*\((.*)\)\s*$", Global.System.Text.RegularExpressions.RegexOptions.Singleline)
+            Dim method As MethodInfo = Nothing
+            If Not invocation.Success OrElse Not Application.Functions.TryGetValue(invocation.Groups(1).Value, method) Then Return False
+            ' The arguments: split at the commas outside quotes and brackets.
+            Dim arguments As New List(Of String), depth = 0, quoted = False, start = 0
+            Dim text = invocation.Groups(2).Value
+            For index = 0 To text.Length - 1
+                Select Case text(index)
+                    Case """"c : quoted = Not quoted
+                    Case "("c : If Not quoted Then depth += 1
+                    Case ")"c : If Not quoted Then depth -= 1
+                    Case ","c
+                        If Not quoted AndAlso depth = 0 Then arguments.Add(text.Substring(start, index - start)) : start = index + 1
+                End Select
+            Next
+            If text.Trim().Length > 0 Then arguments.Add(text.Substring(start))
+            Dim parameters = method.GetParameters()
+            Dim values = arguments.Select(Function(argument, index)
+                                              Dim value = ToObject(Worksheet.Sheet.Evaluate(argument.Trim()))
+                                              Return If(parameters(index).ParameterType Is GetType(String), Convert.ToString(value, CultureInfo.InvariantCulture), value)
+                                          End Function).ToArray()
+            Dim result = method.Invoke(Nothing, values)
+            cell.Value = If(TypeOf result Is Global.ExcelDna.Integration.ExcelError, CType(XLError.NoValueAvailable, XLCellValue), XLCellValue.FromObject(result, CultureInfo.InvariantCulture))
+            Worksheet.UdfFormulas(cell.Address.ToStringRelative()) = formula
+            Return True
+        End Function
+
         ''' <summary>As typing into the cell: a leading = makes a formula, other text is parsed like Excel parses input.</summary>
         Private Sub SetCellValue(cell As IXLCell, value As Object)
             Worksheet.CheckEditable(cell)
+            Worksheet.UdfFormulas.Remove(cell.Address.ToStringRelative())
             If value Is Nothing OrElse TypeOf value Is DBNull Then
                 cell.Clear(XLClearOptions.Contents)
+            ElseIf TypeOf value Is String AndAlso CStr(value).StartsWith("=") AndAlso CStr(value).Length > 1 AndAlso CallUdf(cell, CStr(value).Substring(1)) Then
+                Return
             ElseIf TypeOf value Is String AndAlso CStr(value).StartsWith("=") AndAlso CStr(value).Length > 1 Then
                 cell.FormulaA1 = Worksheet.Parent.StoredFormula(CStr(value).Substring(1))
             ElseIf TypeOf value Is String Then

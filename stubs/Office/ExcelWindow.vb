@@ -139,6 +139,8 @@ Namespace Microsoft.Office.Interop.Excel
                     Next
                 Next
                 Dim selected = TryCast(excel.Selection, Excel.Range)
+                ' The selection's first cell is the current one, where typing goes.
+                If selected IsNot Nothing AndAlso selected.Row <= rowCount AndAlso selected.Column <= columnCount Then grid.CurrentCell = grid.Rows(selected.Row - 1).Cells(selected.Column - 1)
                 grid.ClearSelection()
                 If selected IsNot Nothing Then
                     For Each area In selected.Areas

@@ -1043,16 +1043,10 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>The part of an area that holds anything, so whole rows and columns are not walked cell by cell.</summary>
-        Private Iterator Function UsedAreas() As IEnumerable(Of IXLRange)
+        Private Function UsedAreas() As IEnumerable(Of IXLRange)
             Dim used = Worksheet.Sheet.RangeUsed(XLCellsUsedOptions.AllContents Or XLCellsUsedOptions.NormalFormats Or XLCellsUsedOptions.MergedRanges)
-            If used Is Nothing Then Return
-            For Each area In Areas
-                Dim top = Math.Max(area.RangeAddress.FirstAddress.RowNumber, used.RangeAddress.FirstAddress.RowNumber)
-                Dim left = Math.Max(area.RangeAddress.FirstAddress.ColumnNumber, used.RangeAddress.FirstAddress.ColumnNumber)
-                Dim bottom = Math.Min(area.RangeAddress.LastAddress.RowNumber, used.RangeAddress.LastAddress.RowNumber)
-                Dim right = Math.Min(area.RangeAddress.LastAddress.ColumnNumber, used.RangeAddress.LastAddress.ColumnNumber)
-                If top <= bottom AndAlso left <= right Then Yield Worksheet.Sheet.Range(top, left, bottom, right)
-            Next
+            Dim common = If(used Is Nothing, Nothing, Application.Intersect(Me, New Range(Worksheet, {used})))
+            Return If(common Is Nothing, New List(Of IXLRange), common.Areas)
         End Function
 
         Friend ReadOnly Property FirstStyle As IXLStyle

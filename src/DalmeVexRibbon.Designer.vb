@@ -480,6 +480,7 @@ Partial Class DalmeVexRibbon
         Me.MoreMenu.Items.Add(Me.HelpButton)
         Me.MoreMenu.Label = " "
         Me.MoreMenu.Name = "MoreMenu"
+        Me.MoreMenu.Tag = "MORE"
         Me.MoreMenu.ShowImage = True
         '
         'SettingsButton

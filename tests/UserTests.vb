@@ -151,6 +151,20 @@ Public Class UserTests
     End Sub
 
     <Fact>
+    Public Sub AFreeUsersApiMarketplaceClickPassesTheGateAndIsCountedUnderTheMoreMenu()
+        Dim user = SignIn(DalmeVex.SubscriptionId.LIGHT)
+        Using dialogs As New Dialogs
+            DalmeVex.Globals.Ribbons.Ribbon1.APIMarketplaceButton.PerformClick()
+            ' Past the gate the browser is started, which Mono cannot do here (see the README).
+            Assert.Equal({"Cannot find the specified file"}, dialogs.Seen)
+        End Using
+        DalmeVex.UserStatisticsModule.SaveUserStatisticsToDatabase()
+        Using db = Database()
+            Assert.Equal(1, db.UserStatistics.Where(Function(s) s.UserId = user.Id AndAlso s.Functionality = "MORE").Count())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UsageStatisticsReachTheDatabaseAndWaitInTheirFileWhileItIsDown()
         Dim user = SignIn(DalmeVex.SubscriptionId.PRO, Date.Now.AddDays(30))
         Dim count = Function()
@@ -201,6 +215,9 @@ Public Class UserTests
         End Using
         Assert.Null(DalmeVex.UserService.GetInstance().UserInfo)
         Assert.False(IO.File.Exists(UserFile))
+        ' The click's statistic names the deleted user, and the database refuses it: dropped so later saves go through.
+        DalmeVex.UserStatisticsModule.SaveUserStatisticsToDatabase()
+        IO.File.Delete(DalmeVex.Utils.APPLICATION_DATA_DIRECTORY & "/auth/statistics")
     End Sub
 
     <Fact>

@@ -58,9 +58,15 @@ Public Class PowerQueryTests
         Assert.Equal({"Selected data is more than 1Kb"}, SelectRange(form.CreatePowerQueryButton, sales.Range("A20")))
         Assert.Single(Snapshots(user.Company))
 
+        ' Change Tracker on: its handler fails on the block of cells loaded, and the load goes through.
+        DalmeVex.ChangeTrackerModule.ChangeTracker()
         sales.Range("E10").Select()
         form.SavedPowerQueriesListBox.SelectedIndex = 0
-        form.LoadPowerQueryButton.PerformClick()
+        Using dialogs As New Dialogs
+            form.LoadPowerQueryButton.PerformClick()
+            DalmeVex.ChangeTrackerModule.ChangeTracker()
+            Assert.Empty(dialogs.Seen)
+        End Using
         Assert.False(form.Visible)
         Assert.Equal({"Item", "Price", "Pear", "2.25"}, {Shown(sales, "E10"), Shown(sales, "F10"), Shown(sales, "E12"), Shown(sales, "F12")})
 

@@ -14,7 +14,7 @@ Friend Module SampleWorkbooks
     End Function
 
     ''' <summary>
-    ''' Sales: items with prices, a SUM, a formula on Notes, row 4 and column D hidden, a comment on
+    ''' Sales: items with prices, a SUM, a formula on Notes, row 4 and column D hidden, a plain-text comment on
     ''' B2, the sheet name Fruits, print area A1:C5, the table Prices, a web link and the picture Logo. Notes: the
     ''' workbook name Rate and a link to Sales. Archive: a hidden sheet with a formula.
     ''' </summary>
@@ -51,6 +51,14 @@ Friend Module SampleWorkbooks
             archive.Cell("A1").FormulaA1 = "1+1"
             archive.Hide()
             book.SaveAs(path)
+        End Using
+        ' Its comment as other tools write it: plain text, not runs.
+        Using document = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(path, True)
+            For Each commentText In document.WorkbookPart.WorksheetParts.Where(Function(part) part.WorksheetCommentsPart IsNot Nothing).SelectMany(Function(part) part.WorksheetCommentsPart.Comments.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.CommentText)()).ToList()
+                Dim plain = commentText.InnerText
+                commentText.RemoveAllChildren()
+                commentText.AppendChild(New DocumentFormat.OpenXml.Spreadsheet.Text(plain))
+            Next
         End Using
         Return excel.Workbooks.Open(path)
     End Function

@@ -9,10 +9,11 @@ Public Class WorkbookComparisonTests
         Me.fixture = fixture
     End Sub
 
-    ''' <summary>A copy of the sample with Sales!B3 a word instead of a number and Notes renamed Memo, saved and closed.</summary>
+    ''' <summary>A copy of the sample with Sales!B3 a word instead of a number, a row more on Sales and Notes renamed Memo, saved and closed.</summary>
     Private Function SaveSecondWorkbook() As String
         Dim second = OpenSample(fixture.Excel, "Second.xlsx")
         CType(second.Sheets("Sales"), Worksheet).Range("B3").Value = "n/a"
+        CType(second.Sheets("Sales"), Worksheet).Range("A12").Value = "Extra"
         CType(second.Sheets("Notes"), Worksheet).Name = "Memo"
         second.Save()
         second.Close(False)
@@ -42,10 +43,12 @@ Public Class WorkbookComparisonTests
         Assert.Equal($"Second.xlsx ({IO.Path.GetDirectoryName(secondPath)})", Shown(results, "E1"))
         Assert.Equal({"Sales", "B3", "2.25", "", "Sales", "B3", "n/a"}, Row(results, 2))
         Assert.Equal({"", "B5", "6.75", "", "", "B5", "4.5"}, Row(results, 3))
-        Assert.Equal({"Notes", "", "", "", "Notes (SHEET MISSING)", "", ""}, Row(results, 4))
-        Assert.Equal({"Archive", "", "", "", "Archive", "", ""}, Row(results, 5))
+        ' Each cell once, though one sheet's used range holds the other's.
+        Assert.Equal({"", "A12", "", "", "", "A12", "Extra"}, Row(results, 4))
+        Assert.Equal({"Notes", "", "", "", "Notes (SHEET MISSING)", "", ""}, Row(results, 5))
+        Assert.Equal({"Archive", "", "", "", "Archive", "", ""}, Row(results, 6))
         Dim link = results.Hyperlinks.Cast(Of Hyperlink)().First()
-        Assert.Equal({first.Path & "\First.xlsx", "[First.xlsx]Sales!$B$3"}, {link.Address, link.SubAddress})
+        Assert.Equal({first.FullName, "[First.xlsx]Sales!$B$3"}, {link.Address, link.SubAddress})
         ' Only the opened second workbook is closed again.
         Assert.Equal({first}, fixture.Excel.Workbooks.Skip(1))
         first.Close(False)

@@ -64,6 +64,8 @@ Namespace Microsoft.Office.Interop.Excel
         Friend ReadOnly Functions As New Dictionary(Of String, MethodInfo)(StringComparer.OrdinalIgnoreCase)
         Private _activeWorkbook As Workbook
         Private _selection As Range
+        ''' <summary>The open workbooks, the last active last: closing the active one activates the one before it, as in Excel.</summary>
+        Friend ReadOnly ActivationOrder As New List(Of Workbook)
 
         Public Event SheetSelectionChange As AppEvents_SheetSelectionChangeEventHandler
         Public Event SheetChange As AppEvents_SheetChangeEventHandler
@@ -88,6 +90,8 @@ Namespace Microsoft.Office.Interop.Excel
             Friend Set(value As Workbook)
                 _activeWorkbook = value
                 _selection = Nothing
+                ActivationOrder.Remove(value)
+                If value IsNot Nothing Then ActivationOrder.Add(value)
             End Set
         End Property
 
@@ -119,7 +123,11 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Sub SelectRange(target As Range)
             _selection = target
             Version += 1
-            If EnableEvents Then RaiseEvent SheetSelectionChange(target.Worksheet, target)
+            Try
+                If EnableEvents Then RaiseEvent SheetSelectionChange(target.Worksheet, target)
+            Catch ex As Exception
+                ' Excel raises events over COM: a handler's exception never reaches the code that selected.
+            End Try
         End Sub
 
         ''' <summary>Counts the edits of cells and sheets, so the window knows when to redraw.</summary>
@@ -127,7 +135,11 @@ Namespace Microsoft.Office.Interop.Excel
 
         Friend Sub OnSheetChange(target As Range)
             Version += 1
-            If EnableEvents Then RaiseEvent SheetChange(target.Worksheet, target)
+            Try
+                If EnableEvents Then RaiseEvent SheetChange(target.Worksheet, target)
+            Catch ex As Exception
+                ' As for SheetSelectionChange: the change stands, whatever the handler throws.
+            End Try
         End Sub
 
         ''' <summary>
@@ -206,6 +218,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Function Union(Arg1 As Range, Arg2 As Range) As Range
             Dim areas = Arg1.Areas.ToList()
             For Each added In Arg2.Areas.Where(Function(area) Not areas.Any(Function(held) held.Contains(area)))
+                areas.RemoveAll(Function(held) added.Contains(held))
                 Dim a = added.RangeAddress
                 Dim neighbour = areas.FirstOrDefault(Function(held)
                                                          Dim h = held.RangeAddress
@@ -263,6 +276,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Function Open(Filename As String, Optional UpdateLinks As Object = Nothing, Optional [ReadOnly] As Object = Nothing) As Workbook
             Dim fullName = IO.Path.GetFullPath(Filename)
             Dim book As New XLWorkbook(fullName)
+            ReadPlainTextComments(fullName, book)
             Try
                 book.RecalculateAllFormulas()
             Catch ex As NotImplementedException
@@ -270,6 +284,20 @@ Namespace Microsoft.Office.Interop.Excel
             End Try
             Return Opened(New Workbook(application, book, fullName, IO.Path.GetFileName(fullName)))
         End Function
+
+        ''' <summary>ClosedXML reads a comment's text only from runs; a plain &lt;t&gt;, as other tools write it, is read here.</summary>
+        Private Shared Sub ReadPlainTextComments(fullName As String, book As XLWorkbook)
+            Using document = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(fullName, False)
+                For Each sheet In document.WorkbookPart.Workbook.Sheets.Elements(Of DocumentFormat.OpenXml.Spreadsheet.Sheet)()
+                    Dim comments = TryCast(document.WorkbookPart.GetPartById(sheet.Id), DocumentFormat.OpenXml.Packaging.WorksheetPart)?.WorksheetCommentsPart?.Comments
+                    If comments Is Nothing Then Continue For
+                    For Each comment In comments.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.Comment)()
+                        Dim text = comment.CommentText?.GetFirstChild(Of DocumentFormat.OpenXml.Spreadsheet.Text)()
+                        If text IsNot Nothing Then book.Worksheet(sheet.Name.Value).Cell(comment.Reference.Value).GetComment().AddText(text.Text)
+                    Next
+                Next
+            End Using
+        End Sub
 
         Private Function Opened(workbook As Workbook) As Workbook
             items.Add(workbook)
@@ -279,7 +307,8 @@ Namespace Microsoft.Office.Interop.Excel
 
         Friend Sub Remove(workbook As Workbook)
             items.Remove(workbook)
-            If application.ActiveWorkbook Is workbook Then application.ActiveWorkbook = items.LastOrDefault()
+            application.ActivationOrder.Remove(workbook)
+            If application.ActiveWorkbook Is workbook Then application.ActiveWorkbook = application.ActivationOrder.LastOrDefault()
         End Sub
 
         Public Function GetEnumerator() As IEnumerator(Of Workbook) Implements IEnumerable(Of Workbook).GetEnumerator
@@ -379,7 +408,8 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub Save()
             If fullFileName Is Nothing Then Throw New InvalidOperationException($"{Name} has never been saved: use SaveAs")
             MarkActiveTab()
-            Book.Save(New SaveOptions With {.EvaluateFormulasBeforeSaving = True})
+            ' SaveAs, not Save: after SaveCopyAs, ClosedXML's Save would write to the copy's stream.
+            Book.SaveAs(fullFileName, New SaveOptions With {.EvaluateFormulasBeforeSaving = True})
         End Sub
 
         Public Sub SaveAs(Filename As Object)
@@ -397,11 +427,11 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>Saves a copy to another file; the workbook stays as it is.</summary>
         Public Sub SaveCopyAs(Filename As Object)
-            Using stream As New IO.MemoryStream()
-                MarkActiveTab()
-                Book.SaveAs(stream, New SaveOptions With {.EvaluateFormulasBeforeSaving = True})
-                IO.File.WriteAllBytes(IO.Path.GetFullPath(CStr(Filename)), stream.ToArray())
-            End Using
+            ' Not disposed: ClosedXML keeps the stream as the workbook's source until the next SaveAs.
+            Dim stream As New IO.MemoryStream()
+            MarkActiveTab()
+            Book.SaveAs(stream, New SaveOptions With {.EvaluateFormulasBeforeSaving = True})
+            IO.File.WriteAllBytes(IO.Path.GetFullPath(CStr(Filename)), stream.ToArray())
         End Sub
 
         ''' <summary>

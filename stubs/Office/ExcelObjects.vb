@@ -198,7 +198,8 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property Address As String
             Get
-                Return If(link.IsExternal, link.ExternalAddress.OriginalString.Split("#"c)(0), String.Empty)
+                If Not link.IsExternal Then Return String.Empty
+                Return If(link.ExternalAddress.IsAbsoluteUri AndAlso link.ExternalAddress.IsFile, link.ExternalAddress.LocalPath, link.ExternalAddress.OriginalString.Split("#"c)(0))
             End Get
         End Property
 
@@ -233,7 +234,9 @@ Namespace Microsoft.Office.Interop.Excel
             If String.IsNullOrEmpty(Address) Then
                 link = New XLHyperlink(location)
             Else
-                link = New XLHyperlink(New Uri(If(location = String.Empty, Address, $"{Address}#{location}"), UriKind.RelativeOrAbsolute))
+                ' A file path becomes a file: URI first, so the '#' before the location is not taken into the path.
+                Dim target = New Uri(Address, UriKind.RelativeOrAbsolute)
+                link = New XLHyperlink(If(location = String.Empty, target, New Uri($"{If(target.IsAbsoluteUri AndAlso target.IsFile, target.AbsoluteUri, Address)}#{location}", UriKind.RelativeOrAbsolute)))
             End If
             cell.SetHyperlink(link)
             If TextToDisplay IsNot Nothing Then cell.Value = CStr(TextToDisplay)

@@ -20,6 +20,8 @@ Namespace Microsoft.Office.Interop.Excel
         Private refreshing As Boolean
         Private shownVersion As Integer = -1
         Private shownSheet As Excel.Worksheet
+        Private editStart As String
+        Private selectionPending As Boolean
 
         Public Sub New(excel As Excel.Application)
             Me.excel = excel
@@ -29,7 +31,11 @@ Namespace Microsoft.Office.Interop.Excel
             fileMenu.DropDownItems.Add("Open...", Nothing, AddressOf OpenFile)
             fileMenu.DropDownItems.Add("Save", Nothing, AddressOf SaveFile)
             fileMenu.DropDownItems.Add("Save As...", Nothing, Sub() SaveFileAs())
-            fileMenu.DropDownItems.Add("Close", Nothing, Sub() Close())
+            ' Closes the active workbook; the window stays, with no workbook after the last.
+            fileMenu.DropDownItems.Add("Close", Nothing, Sub()
+                                                             excel.ActiveWorkbook?.Close()
+                                                             RefreshView(True)
+                                                         End Sub)
             menu.Items.AddRange({fileMenu, workbooksMenu})
             Controls.Add(grid)
             Controls.Add(sheetTabs)
@@ -93,6 +99,8 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>Redraws the grid, tabs and title when the workbook, its sheet or its cells changed (or when forced).</summary>
         Public Sub RefreshView(Optional force As Boolean = False)
+            ' A click's selection is taken before the grid is redrawn over it.
+            If selectionPending Then TakeSelection()
             Dim workbook = excel.ActiveWorkbook
             Dim sheet As Excel.Worksheet = If(workbook Is Nothing, Nothing, CType(workbook.ActiveSheet, Excel.Worksheet))
             If Not force AndAlso sheet Is shownSheet AndAlso excel.Version = shownVersion Then Return
@@ -154,9 +162,19 @@ Namespace Microsoft.Office.Interop.Excel
             End Try
         End Sub
 
-        ''' <summary>Selecting cells sets Application.Selection and raises SheetSelectionChange.</summary>
+        ''' <summary>
+        ''' Selecting cells sets Application.Selection and raises SheetSelectionChange. Mono's grid raises
+        ''' SelectionChanged for each cell it unselects on a click, so the selection is taken once it is done.
+        ''' </summary>
         Private Sub SelectionChanged(sender As Object, e As EventArgs)
-            If refreshing OrElse grid.SelectedCells.Count = 0 OrElse shownSheet Is Nothing Then Return
+            If refreshing OrElse selectionPending Then Return
+            selectionPending = True
+            BeginInvoke(New Action(AddressOf TakeSelection))
+        End Sub
+
+        Private Sub TakeSelection()
+            selectionPending = False
+            If grid.SelectedCells.Count = 0 OrElse shownSheet Is Nothing Then Return
             Dim cells = grid.SelectedCells.Cast(Of DataGridViewCell)().ToList()
             Dim target = shownSheet.Range(shownSheet.Cells(cells.Min(Function(c) c.RowIndex) + 1, cells.Min(Function(c) c.ColumnIndex) + 1),
                                           shownSheet.Cells(cells.Max(Function(c) c.RowIndex) + 1, cells.Max(Function(c) c.ColumnIndex) + 1))
@@ -166,14 +184,22 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>A cell being edited shows its formula.</summary>
         Private Sub BeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs)
-            grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = shownSheet.Range(shownSheet.Cells(e.RowIndex + 1, e.ColumnIndex + 1)).Formula
+            editStart = CStr(shownSheet.Range(shownSheet.Cells(e.RowIndex + 1, e.ColumnIndex + 1)).Formula)
+            grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = editStart
         End Sub
 
-        ''' <summary>A typed value or formula (leading =) goes into the cell, which raises SheetChange.</summary>
+        ''' <summary>
+        ''' A typed value or formula (leading =) goes into the cell, which raises SheetChange. Nothing is
+        ''' written when the text did not change; an edit Excel refuses shows its message and is undone.
+        ''' </summary>
         Private Sub EndEdit(sender As Object, e As DataGridViewCellEventArgs)
-            Dim typed = grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+            Dim typed = CStr(grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
             Dim cell = shownSheet.Range(shownSheet.Cells(e.RowIndex + 1, e.ColumnIndex + 1))
-            cell.Value = If(typed Is Nothing OrElse CStr(typed) = String.Empty, Nothing, CStr(typed))
+            Try
+                If typed <> editStart Then cell.Value = If(typed = String.Empty, Nothing, typed)
+            Catch ex As InvalidOperationException
+                MessageBox.Show(Me, ex.Message, "Microsoft Excel")
+            End Try
             BeginInvoke(New Action(Sub() RefreshView(True)))
         End Sub
 

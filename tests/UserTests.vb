@@ -178,7 +178,6 @@ Public Class UserTests
                             DalmeVex.Globals.Ribbons.Ribbon1.TableOfContentsButton.PerformClick()
                         End Using
                     End Sub
-        Dim statisticsFile = DalmeVex.Utils.APPLICATION_DATA_DIRECTORY & "/auth/statistics"
         click()
         DalmeVex.UserStatisticsModule.SaveUserStatisticsToDatabase()
         Assert.Equal(1, count())
@@ -187,14 +186,14 @@ Public Class UserTests
         Try
             click()
             DalmeVex.UserStatisticsModule.SaveUserStatisticsToDatabase()
-            Assert.True(IO.File.Exists(statisticsFile))
+            Assert.True(IO.File.Exists(StatisticsFile))
         Finally
             AsRoot("GRANT INSERT ON dalmevex.* TO 'dalmevex'@'%'")
         End Try
         Assert.Equal(1, count())
         DalmeVex.UserStatisticsModule.SaveUserStatisticsToDatabase()
         Assert.Equal(2, count())
-        Assert.False(IO.File.Exists(statisticsFile))
+        Assert.False(IO.File.Exists(StatisticsFile))
     End Sub
 
     <Fact>
@@ -217,7 +216,7 @@ Public Class UserTests
         Assert.False(IO.File.Exists(UserFile))
         ' The click's statistic names the deleted user, and the database refuses it: dropped so later saves go through.
         DalmeVex.UserStatisticsModule.SaveUserStatisticsToDatabase()
-        IO.File.Delete(DalmeVex.Utils.APPLICATION_DATA_DIRECTORY & "/auth/statistics")
+        IO.File.Delete(StatisticsFile)
     End Sub
 
     <Fact>

@@ -35,6 +35,7 @@ Friend Module Users
     End Sub
 
     Friend ReadOnly Property UserFile As String = DalmeVex.Utils.APPLICATION_DATA_DIRECTORY & "/auth/user"
+    Friend ReadOnly Property StatisticsFile As String = DalmeVex.Utils.APPLICATION_DATA_DIRECTORY & "/auth/statistics"
 
     ''' <summary>Runs SQL as root on the test server.</summary>
     Friend Sub AsRoot(sql As String)

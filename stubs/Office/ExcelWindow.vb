@@ -91,7 +91,9 @@ Namespace Microsoft.Office.Interop.Excel
             Return item
         End Function
 
+        ''' <summary>A cell being typed into is entered first, as Enter does, so the button works on the cell as it then is.</summary>
         Private Sub Click(control As RibbonControl)
+            If grid.IsCurrentCellInEditMode Then grid.EndEdit()
             Dim button = TryCast(control, RibbonButton)
             button?.PerformClick()
             RefreshView(True)

@@ -69,8 +69,8 @@ Public Class AICompletionForm
     Private Sub CreateCodeRunButtonButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CreateCodeRunButtonButton.Click
         CreateCodeRunButtonButton.Enabled = False
         Try
-            CreateCodeRunButton()
-            Me.Close()
+            ' A closed name dialog keeps the form and its answer open.
+            If CreateCodeRunButton() Then Me.Close()
         Catch ex As Exception
             MessageBox.Show($"Failed to create code run button.{vbCrLf}Reason: {ex.Message}", Constants.ERROR_TITLE)
         Finally
@@ -148,14 +148,17 @@ Public Class AICompletionForm
         End If
     End Sub
 
-    Private Sub CreateCodeRunButton()
-        Dim nameForm As New InputForm("Please enter button name", "Button Name", False)
-        If nameForm.ShowDialog = DialogResult.OK Then
-            Dim buttonName = nameForm.Input
-            Dim subName = SaveSubAndGetName(ResponseTextBox.Text)
-            CreateButton(buttonName, subName, Globals.ThisAddIn.Application.ActiveCell)
-        End If
-    End Sub
+    Private Function CreateCodeRunButton() As Boolean
+        Using nameForm As New InputForm("Please enter button name", "Button Name", False)
+            If nameForm.ShowDialog = DialogResult.OK Then
+                Dim buttonName = nameForm.Input
+                Dim subName = SaveSubAndGetName(ResponseTextBox.Text)
+                CreateButton(buttonName, subName, Globals.ThisAddIn.Application.ActiveCell)
+                Return True
+            End If
+        End Using
+        Return False
+    End Function
 
     Private Sub CreateButton(ByVal buttonName As String, ByVal subName As String, ByVal cell As Microsoft.Office.Interop.Excel.Range)
         Dim newButton As Microsoft.Office.Interop.Excel.Button = cell.Parent.Buttons.Add(cell.Left, cell.Top, buttonName.Length * 7, 30)

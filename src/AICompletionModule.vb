@@ -152,7 +152,7 @@ Public Module AICompletionModule
                                                                         ' Reserves data.Count cells under each header for
                                                                         ' the overwrite prompt. For example, a header in D1
                                                                         ' with 3 data values reserves D2:D4.
-                                                                        Utils.Union(outputRange, selectedEntitiesRangeWorksheet(entity.Offset(1, 0), entity.Offset(data.Count, 0)))
+                                                                        Utils.Union(outputRange, selectedEntitiesRangeWorksheet.Range(entity.Offset(1, 0), entity.Offset(data.Count, 0)))
                                                                     End If
                                                                 Next
 
@@ -225,16 +225,17 @@ Public Module AICompletionModule
         Dim tableId As String = selectedCell.Value
         Dim tableCsvData As String = PerformAICompletionRequest($"generate {tableId} in csv format with headers",
                                                                 OpenAIRequestType.TEXT_COMPLETION)
-        ' All double quotes are removed before the text is split into cells.
-        Dim tabularData(,) As Object = Utils.GetTabularData(tableCsvData.Replace("""", String.Empty).Trim())
+        ' Commas inside a quoted field are escaped, so the field stays one cell, and then all double
+        ' quotes are removed before the text is split into cells.
+        Dim tabularData(,) As Object = Utils.GetTabularData(Regex.Replace(tableCsvData, """[^""]*""", Function(field) field.Value.Replace(",", "\,")).Replace("""", String.Empty).Trim())
 
         ' The block is sized from the parsed data. For example, 4 CSV lines of 3 fields give a 4x3
         ' range starting one row under the description.
         Dim outputRange As Range = selectedCell.Offset(1, 0).Resize(tabularData.GetLength(0), tabularData.GetLength(1))
-        ' Header formatting is applied before the overwrite prompt is shown.
-        Utils.FormatTableHeader(outputRange.Worksheet()(outputRange.Cells.Item(1, 1), outputRange.Cells.Item(1, outputRange.Columns.Count)))
 
         If Utils.PromptOutputOverwrite(outputRange) Then
+            ' The header is formatted only once the user agrees to overwrite.
+            Utils.FormatTableHeader(outputRange.Worksheet.Range(outputRange.Cells.Item(1, 1), outputRange.Cells.Item(1, outputRange.Columns.Count)))
             outputRange.Value = tabularData
         End If
     End Sub
@@ -357,10 +358,9 @@ Public Module AICompletionModule
 
             ' An error status makes GetResponse throw a WebException, which the Catch below wraps
             ' with its message.
-            Dim webResponse As HttpWebResponse = request.GetResponse()
-            Dim responseContent As String = New StreamReader(webResponse.GetResponseStream()).ReadToEnd()
-
-            Return JsonConvert.DeserializeObject(Of OpenAIResponse)(responseContent)
+            Using webResponse As HttpWebResponse = request.GetResponse(), reader As New StreamReader(webResponse.GetResponseStream())
+                Return JsonConvert.DeserializeObject(Of OpenAIResponse)(reader.ReadToEnd())
+            End Using
         Catch ex As WebException
             ' Only WebException is wrapped. JSON or stream errors propagate unchanged.
             Throw New Exception($"Failed to perform request to OpenAI.{vbNewLine}Reason: {ex.Message}")
@@ -381,8 +381,8 @@ Public Module AICompletionModule
             name = $"{subName}{i}"
             i += 1
         Loop
-        ' Replace changes every occurrence of the name in the text, not only the declaration.
-        subDefinition = subDefinition.Replace(subName, name)
+        ' Only the declaration is renamed, so other identifiers and text holding the name stay.
+        subDefinition = New Regex($"(?<=sub\s+){subName}(?=\s*\(\s*\))", RegexOptions.IgnoreCase).Replace(subDefinition, name, 1)
 
         codeCompletionsModule.CodeModule.AddFromString(subDefinition)
 

@@ -99,10 +99,11 @@ Module BLSModule
                 requestStream.Write(payload, 0, payload.Length)
             End Using
 
-            Dim reader As StreamReader = New StreamReader(DirectCast(request.GetResponse(), HttpWebResponse).GetResponseStream())
-            Dim response As String = reader.ReadToEnd()
+            Using webResponse = DirectCast(request.GetResponse(), HttpWebResponse), reader As StreamReader = New StreamReader(webResponse.GetResponseStream())
+                Dim response As String = reader.ReadToEnd()
 
-            Return GetBLSResults(response)
+                Return GetBLSResults(response)
+            End Using
         Catch webEx As WebException
             ' Only network failures are wrapped here. Status and JSON errors from GetBLSResults
             ' pass through unchanged.

@@ -87,9 +87,10 @@ Module CellLockingModule
     If (SheetExists(SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME, workbook.Sheets))
       Dim sheet As Excel.Worksheet = workbook.Sheets(SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME)
       Dim lastRow As Integer = GetLastRow(sheet)
-      Dim range As Excel.Range = sheet(sheet.Cells(1, SHEET_NAME_COLUMN), sheet.Cells(lastRow, SHEET_NAME_COLUMN))
+      Dim range As Excel.Range = sheet.Range(sheet.Cells(1, SHEET_NAME_COLUMN), sheet.Cells(lastRow, SHEET_NAME_COLUMN))
       For Each sheetNameCell As Excel.Range In range
-        If sheetNameCell.Value IsNot Nothing
+        ' A name whose sheet was renamed or deleted since is left out.
+        If sheetNameCell.Value IsNot Nothing AndAlso SheetExists(sheetNameCell.Value, workbook.Sheets)
           Dim sheetsWithoutDefaultCellLockName As Excel.Worksheet = workbook.Sheets(sheetNameCell.Value)
           sheetsWithoutDefaultCellLock.Add(sheetsWithoutDefaultCellLockName)
         End If

@@ -45,8 +45,9 @@ Module ChangeTrackerModule
         Return False
     End Function
     Private Sub SheetChange(ByVal sh As Object, ByVal target As Excel.Range)
-        ' Edits that leave the value unchanged are not logged.
-        If trackChange AndAlso target.Value <> previousValue Then
+        ' Edits that leave the value unchanged are not logged. Compared as text, so a number
+        ' replaced by a word is a change rather than a failed conversion.
+        If trackChange AndAlso CStr(target.Value) <> CStr(previousValue) Then
             ' Disarm so that a second edit without reselecting is not logged against a stale old
             ' value.
             trackChange = False

@@ -14,16 +14,18 @@ Module CleanerModule
     End Sub
 
     Public Sub PerformMultipleCleanOptions()
-        Dim optionsForm As New CleanerForm(SettingsModule.MainSettings.CleanerSettings)
-        If (optionsForm.ShowDialog() = DialogResult.OK) Then
-            PerformClean(GetWorkingWorkbook(optionsForm), GetTargetSheet(optionsForm), optionsForm.SelectedCleanOptions)
-        End If
+        Using optionsForm As New CleanerForm(SettingsModule.MainSettings.CleanerSettings)
+            If (optionsForm.ShowDialog() = DialogResult.OK) Then
+                PerformClean(GetWorkingWorkbook(optionsForm), GetTargetSheet(optionsForm), optionsForm.SelectedCleanOptions)
+            End If
+        End Using
     End Sub
 
     Private Sub PerformClean(workbook As Excel.Workbook, target As TargetSheet, selectedOptions As SelectedCleanOptions)
+        Dim calculation As Excel.XlCalculation = Globals.ThisAddIn.Application.Calculation
         Try
-            ' The Finally block also runs on the early Return below, so calculation and silent
-            ' mode are switched back even when the user cancels.
+            ' The Finally block also runs on the early Return below, so the user's calculation mode
+            ' and silent mode are switched back even when the user cancels.
             Globals.ThisAddIn.Application.Calculation = Excel.XlCalculation.xlCalculationManual
             Utils.ToggleApplicationSilentMode(True)
             If Not selectedOptions(CleanOption.HARDCODE_WORKBOOK) AndAlso (selectedOptions(CleanOption.DELETE_NAMED_RANGES) OrElse selectedOptions(CleanOption.DELETE_HIDDEN_ROWS_AND_COLUMNS)) Then
@@ -33,7 +35,7 @@ Module CleanerModule
                     Return
                 End If
             End If
-            If IsPrintAreaRequired(workbook, selectedOptions) Then
+            If IsPrintAreaRequired(workbook, target, selectedOptions) Then
                 MessageBox.Show("Some options require print area to be defined, they will be skipped", Constants.WARNING_TITLE)
             End If
             If selectedOptions(CleanOption.DEFAULT_WORKBOOK_FONT) AndAlso SettingsModule.MainSettings.CleanerSettings.Font Is Nothing Then
@@ -42,13 +44,13 @@ Module CleanerModule
             ' Links are broken before the per-sheet pass. Named ranges are deleted only after
             ' every sheet has been hardcoded, so formulas still resolve while values are captured.
             If selectedOptions(CleanOption.BREAK_ALL_EXTERNAL_LINKS) Then BreakAllExternalLinks(workbook)
-            For Each sheet As Excel.Worksheet In workbook.Sheets
+            For Each sheet As Excel.Worksheet In workbook.Worksheets
                 If IsWorkingSheet(sheet, target) Then PerformClean(sheet, selectedOptions)
             Next
             If selectedOptions(CleanOption.DELETE_NAMED_RANGES) Then DeleteNamedRanges(workbook)
             MessageBox.Show("Operation succeeded!", Constants.SUCCESS_TITLE)
         Finally
-            Globals.ThisAddIn.Application.Calculation = Excel.XlCalculation.xlCalculationAutomatic
+            Globals.ThisAddIn.Application.Calculation = calculation
             Utils.ToggleApplicationSilentMode(False)
         End Try
     End Sub
@@ -72,11 +74,11 @@ Module CleanerModule
         Return CType(IIf(optionsForm.ActiveSheetRadioButton.Checked, TargetSheet.ACTIVE_SHEET, TargetSheet.ALL_SHEETS), TargetSheet)
     End Function
 
-    Private Function IsPrintAreaRequired(workbook As Excel.Workbook, selectedOptions As SelectedCleanOptions) As Boolean
+    Private Function IsPrintAreaRequired(workbook As Excel.Workbook, target As TargetSheet, selectedOptions As SelectedCleanOptions) As Boolean
         If Not selectedOptions(CleanOption.CLEAN_CELLS_OUTSIDE_PRINT_AREA) Then
             Return False
-        ElseIf SettingsModule.MainSettings.CleanerSettings.TargetSheet = TargetSheet.ALL_SHEETS Then
-            For Each sheet As Excel.Worksheet In workbook.Sheets
+        ElseIf target = TargetSheet.ALL_SHEETS Then
+            For Each sheet As Excel.Worksheet In workbook.Worksheets
                 If Not SheetContainsPrintArea(sheet) Then Return True
             Next
             Return False

@@ -17,7 +17,7 @@ Public Class Constants
     Public Shared ReadOnly WARNING_TITLE As String = "Warning"
 
     Public Shared ReadOnly WORD_FILE_FILTER As String = "Word Files|*.doc;*.docx"
-    Public Shared ReadOnly EXCEL_FILE_FILTER As String = "Excel Files|*.xlx;*.xlsx"
+    Public Shared ReadOnly EXCEL_FILE_FILTER As String = "Excel Files|*.xls;*.xlsx"
     Public Shared ReadOnly POWER_POINT_FILE_FILTER As String = "Power Point Files|*.ppt;*.pptx"
     ''' <summary>
     ''' Excel names a sheet's print area with this suffix, for example "Sheet1!Print_Area".

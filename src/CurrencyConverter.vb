@@ -69,10 +69,9 @@ Public Module CurrencyConverterModule
         exchangeRatesRequest.Method = "GET"
 
         Try
-            Dim httpWebResponse = DirectCast(exchangeRatesRequest.GetResponse(), HttpWebResponse)
             ' The response is buffered in memory so the same bytes can be saved and then
             ' deserialized. Position is reset to 0 before each read.
-            Using stream As New MemoryStream()
+            Using httpWebResponse = DirectCast(exchangeRatesRequest.GetResponse(), HttpWebResponse), stream As New MemoryStream()
                 httpWebResponse.GetResponseStream().CopyTo(stream)
                 stream.Position = 0
                 WriteExchangeRatesToFile(stream)
@@ -162,10 +161,9 @@ Public Module CurrencyConverterModule
     End Function
 
     Public Function GetRate(fromCurrency As Currency, toCurrency As Currency) As Decimal
-        ' The result is rounded to two places with banker's rounding. For example, 1 / 1.25 gives
-        ' 0.80, and any rate below 0.005 becomes 0. A zero InverseRate in toCurrency throws
-        ' DivideByZeroException.
-        Return Math.Round(fromCurrency.InverseRate / toCurrency.InverseRate, 2)
+        ' The rate keeps its precision, so a currency worth little, such as the yen, does not round
+        ' to 0. A zero InverseRate in toCurrency throws DivideByZeroException.
+        Return fromCurrency.InverseRate / toCurrency.InverseRate
     End Function
 
 End Module

@@ -102,12 +102,16 @@ Module DistanceModule
     End Function
 
     Function GetGeoLocation(address As String) As GeoLocation
-        Dim geoLocationRequest As HttpWebRequest = WebRequest.Create(GEOLOCATION_URL_TEMPLATE.Replace(ADDRESS_PLACEHOLDER, address))
+        ' The address is encoded, so "&", "#" or "+" in it stay part of the address.
+        Dim geoLocationRequest As HttpWebRequest = WebRequest.Create(GEOLOCATION_URL_TEMPLATE.Replace(ADDRESS_PLACEHOLDER, Uri.EscapeDataString(address)))
         geoLocationRequest.Method = "Get"
         Try
             ' Only the first geocoding result is used, even when the address matches several
             ' places.
-            Dim jsonResponse As JArray = JsonConvert.DeserializeObject(New StreamReader(geoLocationRequest.GetResponse().GetResponseStream()).ReadToEnd())("results")
+            Dim jsonResponse As JArray
+            Using response = geoLocationRequest.GetResponse(), reader As New StreamReader(response.GetResponseStream())
+                jsonResponse = JsonConvert.DeserializeObject(reader.ReadToEnd())("results")
+            End Using
             If jsonResponse.Count = 0 Then
                 ' Raised outside the WebException handler, so it reaches the caller unwrapped.
                 Throw New Exception($"No geo location found For address '{address}'")
@@ -129,7 +133,10 @@ Module DistanceModule
         If ex.Response Is Nothing Then
             Return ex.Message
         Else
-            Dim responseJson As JObject = JsonConvert.DeserializeObject(New StreamReader(ex.Response.GetResponseStream()).ReadToEnd())
+            Dim responseJson As JObject
+            Using response = ex.Response, reader As New StreamReader(response.GetResponseStream())
+                responseJson = JsonConvert.DeserializeObject(reader.ReadToEnd())
+            End Using
             Return If(responseJson.ContainsKey("error_message"), CType(responseJson.GetValue("error_message"), String), ex.Message)
         End If
     End Function

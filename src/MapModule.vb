@@ -76,6 +76,7 @@ Module MapModule
         Catch ex As WebException
             Throw New Exception($"Failed to retrieve map.{vbCrLf}Reason: {ex.Message}")
         Finally
+            response.Close()
             File.Delete(imageFileName)
         End Try
     End Sub
@@ -122,8 +123,9 @@ Module MapModule
         If appended Then
             url += "|"
         End If
-        ' The location is quoted so commas and spaces inside an address stay one value.
-        url += $"""{markerLocation}"""
+        ' The location is quoted so commas and spaces inside an address stay one value, and encoded
+        ' so "&", "#" or "+" in it stay part of the address.
+        url += Uri.EscapeDataString($"""{markerLocation}""")
         Return url
     End Function
 

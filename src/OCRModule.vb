@@ -29,9 +29,10 @@ Module OCRModule
                 requestStream.Write(pdfBytes, 0, pdfBytes.Length)
             End Using
 
-            Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
-            Dim streamReader As New StreamReader(response.GetResponseStream())
-            Dim responseParsed As String = streamReader.ReadToEnd()
+            Dim responseParsed As String
+            Using response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse), streamReader As New StreamReader(response.GetResponseStream())
+                responseParsed = streamReader.ReadToEnd()
+            End Using
             Dim ocrResponse As OCRResponse = JsonConvert.DeserializeObject(Of OCRResponse)(responseParsed)
             CopyOCRFromExcelFile(ocrResponse)
         Catch webEx As WebException
@@ -45,10 +46,12 @@ Module OCRModule
         request.Method = "GET"
 
         Dim url = New Uri(ocrResponse.OutputFileUrl)
-        Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
         Dim downloadPath As String = $"{Path.GetTempPath()}/{Path.GetFileName(url.LocalPath)}"
-        SaveToFile(downloadPath, response.GetResponseStream())
         Try
+            ' Saved inside the Try, so a download that fails partway is deleted too.
+            Using response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
+                SaveToFile(downloadPath, response.GetResponseStream())
+            End Using
             ToggleApplicationSilentMode(True)
             Dim activeSheets As Sheets = Globals.ThisAddIn.Application.ActiveWorkbook.Sheets
             Dim activeSheet As Worksheet = Globals.ThisAddIn.Application.ActiveWorkbook.ActiveSheet

@@ -93,7 +93,9 @@ Module SettingsModule
 
     Public Sub CheckAndInstallLatestVersion()
         Using dbContext = New DatabaseEntities()
-            Dim latestVersion As String = dbContext.Versions.Max(Function(versionEntry) versionEntry.VersionNumber)
+            ' Versions are ordered part by part as numbers, so 3.10.0 comes after 3.7.0.
+            Dim latestVersionNumber As String = dbContext.Versions.Select(Function(versionEntry) versionEntry.VersionNumber).AsEnumerable().OrderBy(Function(number) System.Version.Parse(RemoveAlphabeticCharacters(number))).LastOrDefault()
+            Dim latestVersion As String = latestVersionNumber
             If latestVersion Is Nothing Then
                 latestVersion = VERSION_NUMBER
             Else
@@ -101,11 +103,11 @@ Module SettingsModule
 
             End If
 
-            If VERSION_NUMBER >= latestVersion Then
+            If System.Version.Parse(VERSION_NUMBER) >= System.Version.Parse(latestVersion) Then
                 MessageBox.Show($"{GetApplicationName()} is up to date", INFO_TITLE)
             Else
                 If MessageBox.Show($"There is a new version {latestVersion}{vbCrLf}{vbCrLf}Would you Like to install it?", INFO_TITLE, MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                    Dim installerPath As String = DownloadVersion(latestVersion)
+                    Dim installerPath As String = DownloadVersion(latestVersionNumber)
 
                     If MessageBox.Show($"Installer is downloaded at '{installerPath}'{vbCrLf}{vbCrLf}Click 'OK' to run installer", INFO_TITLE, MessageBoxButtons.OKCancel) = DialogResult.OK Then
                         Process.Start(installerPath)

@@ -33,7 +33,7 @@ Module TableOfContentsModule
             Dim lastRow = 3
             Dim sheetNumber = 1
 
-            For Each worksheet As Worksheet In workbook.Sheets
+            For Each worksheet As Worksheet In workbook.Worksheets
 
                 If worksheet Is tableOfContentsSheet Then Continue For
 
@@ -222,7 +222,7 @@ Module TableOfContentsModule
     End Function
 
     Private Function GetSheetStatus(worksheet As Worksheet) As String
-        Return IIf(worksheet.Visible, "Visible", "Hidden")
+        Return IIf(worksheet.Visible = XlSheetVisibility.xlSheetVisible, "Visible", "Hidden")
     End Function
 
     Private Function GetOrCreateTableOfContentsSheet(workbook As Workbook) As Worksheet

@@ -16,14 +16,14 @@ Module UpdateLinksModule
 
     Public Function GetFilePath(filter As String) As String
 
-        Dim openFileDialog As New OpenFileDialog With {.Filter = filter}
-
-        If openFileDialog.ShowDialog = DialogResult.OK Then
-            GetFilePath = openFileDialog.FileName
-        Else
-            ' A cancelled dialog returns Nothing, which callers treat as no path chosen.
-            GetFilePath = Nothing
-        End If
+        Using openFileDialog As New OpenFileDialog With {.Filter = filter}
+            If openFileDialog.ShowDialog = DialogResult.OK Then
+                GetFilePath = openFileDialog.FileName
+            Else
+                ' A cancelled dialog returns Nothing, which callers treat as no path chosen.
+                GetFilePath = Nothing
+            End If
+        End Using
     End Function
 
     Public Sub ValidateIsWorkbookSaved(workbook As Excel.Workbook)

@@ -16,7 +16,10 @@ Module UserStatisticsModule
             Dim functionalityName = GetFunctionalityName(functionality)
 
             If Not String.IsNullOrWhiteSpace(functionalityName) Then
-                UserStatistics.Add(New UserStatisticLocal() With {.UserId = userInfo.UserId, .Functionality = functionalityName, .UsageDate = DateTime.UtcNow})
+                ' The save thread takes its copy of the list under the same lock.
+                SyncLock UserStatistics
+                    UserStatistics.Add(New UserStatisticLocal() With {.UserId = userInfo.UserId, .Functionality = functionalityName, .UsageDate = DateTime.UtcNow})
+                End SyncLock
             End If
         End If
     End Sub
@@ -81,16 +84,23 @@ Module UserStatisticsModule
     End Function
 
     Private Sub SaveUserStatisticsToDatabase(statisticsToSave As List(Of UserStatisticLocal))
+        ' A copy is saved, so a record that a click adds meanwhile waits for the next save.
+        Dim statistics As List(Of UserStatisticLocal)
+        SyncLock UserStatistics
+            statistics = statisticsToSave.ToList()
+        End SyncLock
         Using db As New DatabaseEntities()
-            For Each statistic In statisticsToSave
+            For Each statistic In statistics
                 db.UserStatistics.Add(New UserStatistic() With {.UserId = statistic.UserId, .Functionality = statistic.Functionality, .Date = statistic.UsageDate})
             Next
 
             db.SaveChanges()
         End Using
 
-        ' Cleared only after SaveChanges succeeds, so failed records remain for the file fallback.
-        statisticsToSave.Clear()
+        ' Removed only after SaveChanges succeeds, so failed records remain for the file fallback.
+        SyncLock UserStatistics
+            statisticsToSave.RemoveAll(AddressOf statistics.Contains)
+        End SyncLock
     End Sub
 
     Private Sub SaveUserStatisticsToFile()
@@ -100,19 +110,25 @@ Module UserStatisticsModule
 
         Dim savedStatistics = GetUserStatisticsFromFile()
         Dim statisticsList As List(Of UserStatisticLocal)
+        Dim statistics As List(Of UserStatisticLocal)
+        SyncLock UserStatistics
+            statistics = UserStatistics.ToList()
+        End SyncLock
         If savedStatistics IsNot Nothing Then
             ' Existing file records are kept by merging them with the new ones before rewriting.
             statisticsList = savedStatistics
-            statisticsList.AddRange(UserStatistics)
+            statisticsList.AddRange(statistics)
         Else
-            statisticsList = UserStatistics
+            statisticsList = statistics
         End If
 
         If statisticsList.Count > 0 Then
             Try
                 File.WriteAllBytes(USER_STATISTICS_FILE_PATH, Utils.Encrypt(JsonConvert.SerializeObject(statisticsList)))
-                ' Cleared only once the file write succeeds.
-                UserStatistics.Clear()
+                ' Removed only once the file write succeeds; a record added meanwhile stays.
+                SyncLock UserStatistics
+                    UserStatistics.RemoveAll(AddressOf statistics.Contains)
+                End SyncLock
             Catch ex As JsonException
             End Try
         End If

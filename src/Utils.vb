@@ -319,9 +319,9 @@ Public Module Utils
     End Sub
 
     Public Function GetTabularStringData(range As Range) As String
-        ' A single-cell range gives a scalar Value instead of a 2-D array, so a blank or text cell
-        ' is escaped and returned as one field.
-        If range.Value Is Nothing OrElse range.Value.GetType Is GetType(String) Then
+        ' A single-cell range gives a scalar Value instead of a 2-D array, so a blank, text or
+        ' number cell is escaped and returned as one field.
+        If Not TypeOf range.Value Is Object(,) Then
             Return EscapeDelimiters(range.Value)
         End If
 
@@ -359,8 +359,8 @@ Public Module Utils
             Dim columnRegex As New Text.RegularExpressions.Regex($"(?<!{ESCAPE_CHARACTER}{ESCAPE_CHARACTER}){COLUMN_DELIMITER}")
             Dim escapedColumns() As String = columnRegex.Split(row)
             ' ReDim Preserve may only resize the last dimension, so the row bound is always the
-            ' full split count and only the column bound follows the current row.
-            ReDim Preserve values(escapedRows.Length - 1, escapedColumns.Length - 1)
+            ' full split count and only the column bound grows to the widest row so far.
+            ReDim Preserve values(escapedRows.Length - 1, Math.Max(values.GetUpperBound(1), escapedColumns.Length - 1))
             Dim columnCount As Integer = 0
             For Each escapedColumn As String In escapedColumns
                 values(rowCount, columnCount) = UnescapeDelimiters(escapedColumn)

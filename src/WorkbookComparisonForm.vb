@@ -125,7 +125,7 @@ Public Class WorkbookComparisonForm
         End If
 
         Try
-            For Each worksheet As Excel.Worksheet In workbook.Sheets
+            For Each worksheet As Excel.Worksheet In workbook.Worksheets
                 sheetName = worksheet.Name
 
                 'Cannot compare the COMPARISON_RESULTS

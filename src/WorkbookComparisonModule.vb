@@ -24,11 +24,13 @@ Module WorkbookComparisonModule
         If (workbookComparisonForm.ShowDialog() = DialogResult.OK) Then
             Dim comparisonSheetsNames As New HashSet(Of String)
             Dim firstWorkbook As Workbook = GetFirstWorkbook(workbookComparisonForm)
-            Dim secondWorkbook As Workbook = GetSecondWorkbook(workbookComparisonForm)
+            Dim secondWorkbook As Workbook = Nothing
             Try
+                ' Opened inside the Try, so the first workbook is closed when this fails.
+                secondWorkbook = GetSecondWorkbook(workbookComparisonForm)
                 Dim comparisonResults As New ComparisonResults() With {.FirstWorkbook = firstWorkbook, .SecondWorkbook = secondWorkbook}
                 If (workbookComparisonForm.EntireWorkbookRadioButton.Checked) Then
-                    For Each worksheet As Worksheet In firstWorkbook.Sheets
+                    For Each worksheet As Worksheet In firstWorkbook.Worksheets
                         ' Skips the results sheet from an earlier run. Only the first workbook's
                         ' sheets are iterated, so a sheet that exists only in the second workbook
                         ' is never listed.
@@ -54,7 +56,7 @@ Module WorkbookComparisonModule
                     firstWorkbook.Close(False)
                 End If
 
-                If (secondWorkbook IsNot currentWorkbook AndAlso secondWorkbook IsNot firstWorkbook) Then
+                If (secondWorkbook IsNot Nothing AndAlso secondWorkbook IsNot currentWorkbook AndAlso secondWorkbook IsNot firstWorkbook) Then
                     secondWorkbook.Close(False)
                 End If
             End Try
@@ -105,8 +107,6 @@ Module WorkbookComparisonModule
             comparisonDifferencesSheet.Cells(currentRow, GetSecondWorkbookColumn(
                 SHEET_NAME_COLUMN)) = GetWorksheetNameWithMissingText(worksheetComparisonResult.SecondWorksheet)
             If (worksheetComparisonResult.CellDifferences IsNot Nothing) Then
-                Dim firstWoksheet = worksheetComparisonResult.FirstWorksheet.Worksheet
-                Dim secondWoksheet = worksheetComparisonResult.SecondWorksheet.Worksheet
                 For Each CellDifference As CellDifference In worksheetComparisonResult.CellDifferences
                     ' The address is relative and taken from the first cell. It is reused for the
                     ' second workbook because both cells share the same position.
@@ -115,7 +115,7 @@ Module WorkbookComparisonModule
                                                                    ReferenceStyle:=XlReferenceStyle.xlA1)
                     Dim firstWorkbookCell As Range = comparisonDifferencesSheet.Cells(currentRow, CELL_ADDRESS_COLUMN)
                     firstWorkbookCell.Value = cellAddress
-                    firstWoksheet.Hyperlinks.Add(firstWorkbookCell, GetWorkbookPathWithName(comparisonResults.FirstWorkbook),
+                    comparisonDifferencesSheet.Hyperlinks.Add(firstWorkbookCell, GetWorkbookPathWithName(comparisonResults.FirstWorkbook),
                                                            CellDifference.FirstCell.Address(ReferenceStyle:=XlReferenceStyle.xlA1,
                                                                                             External:=True))
 
@@ -125,7 +125,7 @@ Module WorkbookComparisonModule
                     Dim secondWorkbookCell As Range = comparisonDifferencesSheet.Cells(
                         currentRow, GetSecondWorkbookColumn(CELL_ADDRESS_COLUMN))
                     secondWorkbookCell.Value = cellAddress
-                    secondWoksheet.Hyperlinks.Add(secondWorkbookCell, GetWorkbookPathWithName(comparisonResults.SecondWorkbook),
+                    comparisonDifferencesSheet.Hyperlinks.Add(secondWorkbookCell, GetWorkbookPathWithName(comparisonResults.SecondWorkbook),
                                                            CellDifference.SecondCell.Address(ReferenceStyle:=XlReferenceStyle.xlA1,
                                                                                              External:=True))
 
@@ -177,11 +177,11 @@ Module WorkbookComparisonModule
         ' Union only accepts ranges on the same sheet. The second sheet's used-range address is
         ' therefore resolved on the first sheet, which adds cells that are used only in the second
         ' sheet.
-        For Each usedRange As Range In Globals.ThisAddIn.Application.Union(firstWorksheetSheet.UsedRange, firstWorksheetSheet(secondWorksheetSheet.UsedRange.Address))
+        For Each usedRange As Range In Globals.ThisAddIn.Application.Union(firstWorksheetSheet.UsedRange, firstWorksheetSheet.Range(secondWorksheetSheet.UsedRange.Address))
             Dim firstCell = usedRange
             ' Cells are paired by address, so sheets with different names are compared position by
             ' position.
-            Dim secondWorkbookRange = secondWorksheetSheet(firstCell.Address)
+            Dim secondWorkbookRange = secondWorksheetSheet.Range(firstCell.Address)
             ' Only cell values are compared. Formulas and formatting that give the same value
             ' count as equal. Compared as text, so a number against a word is a difference rather
             ' than a failed conversion.

@@ -117,10 +117,12 @@ Public Class AICompletionTests
 
     <Fact>
     Public Sub TheTableCreatorWritesTheCsvAnswerUnderTheActiveCellWithAFormattedHeader()
-        Dim sheet = NewSheet("B2", "apple pear fig")
+        Dim sheet = NewSheet("B2", "apple ""pear, ripe"" fig")
         sheet.Range("B2").Select()
         Run(AddressOf DalmeVex.AICompletionModule.PerformAITableCreation)
-        Assert.Equal({"Word", "Letters", "apple", "5", "fig", "3"}, {Shown(sheet, "B3"), Shown(sheet, "C3"), Shown(sheet, "B4"), Shown(sheet, "C4"), Shown(sheet, "B6"), Shown(sheet, "C6")})
+        Assert.Equal({"Word", "Letters", "apple", "5", "pear, ripe", "8", "fig", "3"}, {Shown(sheet, "B3"), Shown(sheet, "C3"), Shown(sheet, "B4"), Shown(sheet, "C4"), Shown(sheet, "B5"), Shown(sheet, "C5"), Shown(sheet, "B6"), Shown(sheet, "C6")})
+        ' A row shorter than the one before keeps the wider one's cells.
+        Assert.Equal({"a", "b", "c", Nothing}, DalmeVex.Utils.GetTabularData("a,b" & vbLf & "c").Cast(Of Object)())
         Assert.Equal(ColorTranslator.ToOle(Color.LightSkyBlue), CInt(sheet.Range("C3").Interior.Color))
         sheet.Parent.Close(False)
     End Sub

@@ -45,6 +45,17 @@ Public Class CellLockingTests
         Assert.False(Editable(sales, "B2"))
         Assert.False(Editable(sales, "C2"))
         Assert.True(Editable(sales, "A2"))
+
+        ' A sheet renamed since is left out of the list, and locking goes on.
+        sales.Name = "Sales 2024"
+        workbook.Save()
+        workbook.Close(False)
+        workbook = fixture.Excel.Workbooks.Open(path)
+        sales = workbook.Sheets("Sales 2024")
+        sales.Activate()
+        sales.Range("A2").Select()
+        DalmeVex.CellLockingModule.LockCells()
+        Assert.Equal("Sales 2024", Shown(workbook.Sheets(MEMORY_SHEET_NAME), "A1"))
         workbook.Close(False)
     End Sub
 

@@ -22,8 +22,11 @@ Public Class MacroBuilderTests
                     form.InputTextBox.Text = "say hello world"
                     form.SubmitButton.PerformClick()
                     form.TestCodeButton.PerformClick()
+                    ' Closing the name dialog creates no button and keeps the answer open.
+                    form.CreateCodeRunButtonButton.PerformClick()
                     form.CreateCodeRunButtonButton.PerformClick()
                 End Sub)
+            dialogs.Answer(Of DalmeVex.InputForm)(Sub(form) form.Close())
             dialogs.Answer(Of DalmeVex.InputForm)(
                 Sub(form)
                     form.InputTextBox.Text = "Greet"

@@ -88,6 +88,11 @@ Public Class PowerQueryTests
         form.DeletePowerQueryButton.PerformClick()
         Assert.Empty(form.SavedPowerQueriesListBox.Items)
         Assert.Empty(Snapshots(user.Company))
+
+        ' A single number is one field.
+        form.PowerQueryNameTextBox.Text = "Price"
+        Assert.Equal({"Power query 'Price' created"}, SelectRange(form.CreatePowerQueryButton, sales.Range("B2")))
+        Assert.Equal("1.5", Snapshots(user.Company).Single().Data)
         form.Close()
         workbook.Close(False)
     End Sub

@@ -26,13 +26,13 @@ Public Class WebServiceTests
 
     <Fact>
     Public Sub DistancesFromTheFirstAddressAreWrittenBesideEachOtherInTheChosenUnit()
-        Dim sheet = NewSheet("A1", "Paris", "A2", "London", "A3", "Berlin")
+        Dim sheet = NewSheet("A1", "Paris", "A2", "London", "A3", "Berlin", "A4", "Trinidad & Tobago")
         Dim unit = MapSettings.DistanceUnit
         Try
             MapSettings.DistanceUnit = DalmeVex.DistanceUnit.KILOMETER
-            sheet.Range("A1:A3").Select()
+            sheet.Range("A1:A4").Select()
             DalmeVex.DistanceModule.CalculateDistance()
-            Assert.Equal({"", "343.56 km(s)", "877.47 km(s)"}, {Shown(sheet, "B1"), Shown(sheet, "B2"), Shown(sheet, "B3")})
+            Assert.Equal({"", "343.56 km(s)", "877.47 km(s)", "7193.84 km(s)"}, {Shown(sheet, "B1"), Shown(sheet, "B2"), Shown(sheet, "B3"), Shown(sheet, "B4")})
 
             MapSettings.DistanceUnit = DalmeVex.DistanceUnit.MILE
             Using dialogs As New Dialogs
@@ -55,13 +55,14 @@ Public Class WebServiceTests
 
     <Fact>
     Public Sub AMapPictureIsPlacedUnderTheAddressesAndUnknownOnesAreReported()
-        Dim sheet = NewSheet("A1", "Paris", "A2", "Atlantis", "A3", "Rome")
+        Dim sheet = NewSheet("A1", "Paris", "A2", "Atlantis", "A3", "Trinidad & Tobago")
         sheet.Range("A1:A3").Select()
         Using dialogs As New Dialogs
             DalmeVex.MapModule.CreateMap()
             Assert.Single(dialogs.Seen)
             Assert.StartsWith($"There are some invalid marker locations.{vbCrLf}{vbCrLf}", dialogs.Seen(0))
             Assert.Contains("Atlantis", dialogs.Seen(0))
+            Assert.DoesNotContain("Trinidad", dialogs.Seen(0))
         End Using
         Dim picture = sheet.Shapes.Cast(Of Shape)().Single()
         Assert.Equal(Microsoft.Office.Core.MsoShapeType.msoPicture, picture.Type)
@@ -144,7 +145,7 @@ Public Class WebServiceTests
                           End Using
                       End Sub
         convert("USD", "EUR")
-        Assert.Equal({"92", "note", "18.4"}, {Shown(sheet, "A1"), Shown(sheet, "A2"), Shown(sheet, "A3")})
+        Assert.Equal({"92.1499999992444", "note", "18.4299999998489"}, {Shown(sheet, "A1"), Shown(sheet, "A2"), Shown(sheet, "A3")})
 
         ' The rates are kept in exchange-rates.xml and fetched again once they are a day old.
         Dim cache = DalmeVex.Utils.APPLICATION_DATA_DIRECTORY & "/exchange-rates.xml"
@@ -152,12 +153,12 @@ Public Class WebServiceTests
         IO.File.WriteAllText(cache, stale)
         GetType(DalmeVex.ThisAddIn).Assembly.GetType("DalmeVex.CurrencyConverterModule").GetField("exchangeRates", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
         convert("EUR", "USD")
-        Assert.Equal("100.28", Shown(sheet, "A1"))
+        Assert.Equal("100", Shown(sheet, "A1"))
         Assert.True(Date.Now.Subtract(Date.Parse(Xml.Linq.XDocument.Load(cache).Root.Element("pubDate").Value)).TotalDays < 1)
 
-        ' Rates are rounded to two places, halves to even.
+        ' Rates keep their precision, so a currency worth little does not round to nothing.
         Dim rate = Function(fromInverse As Decimal, toInverse As Decimal) DalmeVex.CurrencyConverterModule.GetRate(New DalmeVex.Currency With {.InverseRate = fromInverse}, New DalmeVex.Currency With {.InverseRate = toInverse})
-        Assert.Equal({0.12D, 1.25D, 0D}, {rate(1, 8), rate(1, 0.8D), rate(1, 500)})
+        Assert.Equal({0.125D, 1.25D, 0.002D}, {rate(1, 8), rate(1, 0.8D), rate(1, 500)})
         sheet.Parent.Close(False)
     End Sub
 
@@ -209,6 +210,15 @@ Public Class WebServiceTests
         End Using
         Dim installer = $"{IO.Path.GetTempPath()}/DalmeVex-3.7.0.exe"
         Assert.Equal({"SettingsForm", $"There is a new version 3.7.0{vbCrLf}{vbCrLf}Would you Like to install it?", $"Installer is downloaded at '{installer}'{vbCrLf}{vbCrLf}Click 'OK' to run installer"}, check())
+        Assert.True(IO.File.Exists(installer))
+
+        ' Versions compare part by part as numbers, and the newest is downloaded by its stored number.
+        Using db = Users.Database()
+            db.Versions.Add(New DalmeVex.Version With {.VersionNumber = "3.10.0 beta", .Date = Date.Now, .Url = "http://127.0.0.1:8750/files/DalmeVex-3.7.0.exe"})
+            db.SaveChanges()
+        End Using
+        installer = $"{IO.Path.GetTempPath()}/DalmeVex-3.10.0 beta.exe"
+        Assert.Equal({"SettingsForm", $"There is a new version 3.10.0{vbCrLf}{vbCrLf}Would you Like to install it?", $"Installer is downloaded at '{installer}'{vbCrLf}{vbCrLf}Click 'OK' to run installer"}, check())
         Assert.True(IO.File.Exists(installer))
         Using db = Users.Database()
             db.Versions.RemoveRange(db.Versions)

@@ -22,7 +22,7 @@ Public Class WorksheetFunctionTests
         Users.SignIn(DalmeVex.SubscriptionId.PRO, Date.Now.AddDays(30))
         sheet.Range("B1").Formula = "=AI(""hello "" & ""there"")"
         sheet.Range("B2").Value = "=EXCH(""usd"", ""EUR"", A1*2)"
-        Assert.Equal({"Answer: hello there", "184"}, {Shown(sheet, "B1"), Shown(sheet, "B2")})
+        Assert.Equal({"Answer: hello there", "184.299999998489"}, {Shown(sheet, "B1"), Shown(sheet, "B2")})
         Assert.Equal("=EXCH(""usd"", ""EUR"", A1*2)", sheet.Range("B2").Formula)
         Assert.True(sheet.Range("B2").HasFormula)
         sheet.Parent.Close(False)

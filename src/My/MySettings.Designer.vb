@@ -64,7 +64,7 @@ Namespace My
         
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://www.ocrwebservice.com/restservices/processDocument?language=english&gettext=true&outputformat=xlsx")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://www.ocrwebservice.com/restservices/processDocument?language=english&gettext=true&outputformat=xlsx")>  _
         Public ReadOnly Property OCRServiceUrl() As String
             Get
                 Return CType(Me("OCRServiceUrl"),String)

@@ -632,13 +632,6 @@ Namespace Microsoft.Office.Interop.Excel
             Parent.ActiveSheet = Me
         End Sub
 
-        ''' <summary>sheet(Cell1, Cell2) is sheet.Range(Cell1, Cell2).</summary>
-        Default Public ReadOnly Property Item(Cell1 As Object, Optional Cell2 As Object = Nothing) As Range
-            Get
-                Return Range(Cell1, Cell2)
-            End Get
-        End Property
-
         ''' <summary>Shows the sheet's grid lines (the window's DisplayGridlines).</summary>
         Friend Property ShowGridLines As Boolean
             Get

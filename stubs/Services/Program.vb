@@ -174,8 +174,9 @@ Module Program
         m = Regex.Match(p, "^generate (.+) in csv format with headers$", RX)
         If m.Success Then
             Dim csv As New StringBuilder("Word,Letters")
-            For Each word In Regex.Split(m.Groups(1).Value, "[\s,]+").Where(Function(w) w <> "")
-                csv.Append(vbLf & word & "," & word.Count(AddressOf Char.IsLetter))
+            ' A quoted phrase is one word, and a word holding a comma is quoted as CSV does.
+            For Each word In Regex.Matches(m.Groups(1).Value, """[^""]*""|[^\s,""]+").Cast(Of Match)().Select(Function(w) w.Value.Trim(""""c)).Where(Function(w) w <> "")
+                csv.Append(vbLf & If(word.Contains(","), $"""{word}""", word) & "," & word.Count(AddressOf Char.IsLetter))
             Next
             Return csv.ToString()
         End If

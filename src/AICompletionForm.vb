@@ -102,7 +102,7 @@ Public Class AICompletionForm
     End Function
 
     Private Sub SubmitInput()
-        Dim prompt = AICompletionModule.DecorateIAIPrompt(InputTextBox.Text, AICompletionType)
+        Dim prompt = AICompletionModule.DecorateAIPrompt(InputTextBox.Text, AICompletionType)
         Dim response = AICompletionModule.PerformAICompletionRequest(
             New OpenAIRequest With {.Prompt = prompt, .Model = OpenAIRequestType.Model, .MaxTokens = OpenAIRequestType.MaxTokens})
         If response.Choices.Count > 0 Then

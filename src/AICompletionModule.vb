@@ -46,7 +46,7 @@ Public Module AICompletionModule
 
                 ' One request per non-blank cell, sent in sequence; a failed request throws and
                 ' stops the loop, keeping answers already written.
-                Dim aiResponse As String = PerformAICompletionRequest($"Translate '{input}' to {languageForm.Langauge.Name} language", OpenAIRequestType.TEXT_COMPLETION)
+                Dim aiResponse As String = PerformAICompletionRequest($"Translate '{input}' to {languageForm.SelectedLanguage.Name} language", OpenAIRequestType.TEXT_COMPLETION)
 
                 outputRange.Value = aiResponse
             Next
@@ -442,7 +442,7 @@ Public Module AICompletionModule
     ''' <summary>
     ''' TEXT and any other type pass the input through unchanged.
     ''' </summary>
-    Function DecorateIAIPrompt(input As String, AICompletionType As AICompletionType) As String
+    Function DecorateAIPrompt(input As String, AICompletionType As AICompletionType) As String
         If AICompletionType = AICompletionType.MACRO Then
             Return $"create a macro in VBA to {input}"
         ElseIf AICompletionType = AICompletionType.FORMULA Then

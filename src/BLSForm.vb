@@ -128,7 +128,7 @@ Public Class BLSForm
         EnableOrDisableOkButton()
     End Sub
 
-    Private Sub ComboBox_Change(ByVal sneder As Object, ByVal e As EventArgs) Handles MeasureComboBox.SelectedIndexChanged, AreaTypeComboBox.SelectedIndexChanged, EmploymentAreaComboBox.SelectedIndexChanged, ItemComboBox.SelectedIndexChanged, CPIAreaComboBox.SelectedIndexChanged, PeriodicityComboBox.SelectedIndexChanged, SeasonalComboBox.SelectedIndexChanged
+    Private Sub ComboBox_Change(ByVal sender As Object, ByVal e As EventArgs) Handles MeasureComboBox.SelectedIndexChanged, AreaTypeComboBox.SelectedIndexChanged, EmploymentAreaComboBox.SelectedIndexChanged, ItemComboBox.SelectedIndexChanged, CPIAreaComboBox.SelectedIndexChanged, PeriodicityComboBox.SelectedIndexChanged, SeasonalComboBox.SelectedIndexChanged
         EnableOrDisableOkButton()
     End Sub
 

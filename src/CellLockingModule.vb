@@ -1,7 +1,7 @@
 Imports Microsoft.Office.Interop
 Module CellLockingModule
 
-  Private Const SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME _
+  Private Const SHEETS_WITHOUT_DEFAULT_CELL_LOCK_SHEET_NAME _
     As String = "cf7ad9adc8054166a332862256aac94"
 
   Private Const SHEET_NAME_COLUMN As Integer = 1
@@ -35,7 +35,7 @@ Module CellLockingModule
       LoadSheetsWithoutDefaultCellLock(workbook)
       If ([lock] AndAlso Not SheetsWithoutDefaultCellLock(workbook).Contains(sheet))
         sheet.Cells.Locked = False
-        SaveSheetWithouDefaultCellLock(workbook, sheet)
+        SaveSheetWithoutDefaultCellLock(workbook, sheet)
       End If
 
       range.Locked = [lock]
@@ -69,7 +69,7 @@ Module CellLockingModule
     Return password
   End Function
 
-  Private Sub SaveSheetWithouDefaultCellLock(ByVal workbook As Excel.Workbook, ByVal sheet As Excel.Worksheet)
+  Private Sub SaveSheetWithoutDefaultCellLock(ByVal workbook As Excel.Workbook, ByVal sheet As Excel.Worksheet)
     LoadSheetsWithoutDefaultCellLock(workbook)
     SheetsWithoutDefaultCellLock(workbook).Add(sheet)
     PersistSheetsWithoutDefaultCellLock(workbook, SheetsWithoutDefaultCellLock(workbook))
@@ -84,8 +84,8 @@ Module CellLockingModule
 
   Private Function GetSheetsWithoutDefaultCellLock(ByVal workbook As Excel.Workbook) As HashSet(Of Excel.Worksheet)
     Dim sheetsWithoutDefaultCellLock As HashSet(Of Excel.Worksheet) = New HashSet(Of Excel.Worksheet)
-    If (SheetExists(SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME, workbook.Sheets))
-      Dim sheet As Excel.Worksheet = workbook.Sheets(SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME)
+    If (SheetExists(SHEETS_WITHOUT_DEFAULT_CELL_LOCK_SHEET_NAME, workbook.Sheets))
+      Dim sheet As Excel.Worksheet = workbook.Sheets(SHEETS_WITHOUT_DEFAULT_CELL_LOCK_SHEET_NAME)
       Dim lastRow As Integer = GetLastRow(sheet)
       Dim range As Excel.Range = sheet.Range(sheet.Cells(1, SHEET_NAME_COLUMN), sheet.Cells(lastRow, SHEET_NAME_COLUMN))
       For Each sheetNameCell As Excel.Range In range
@@ -102,8 +102,8 @@ Module CellLockingModule
 
   Private Sub PersistSheetsWithoutDefaultCellLock(ByVal workbook As Excel.Workbook, ByVal sheetsWithoutDefaultCellLock As HashSet(Of Excel.Worksheet))
     If (sheetsWithoutDefaultCellLock.Count = 0)
-      If (SheetExists(SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME, workbook.Sheets))
-        Dim sheet As Excel.Worksheet = workbook.Sheets(SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME)
+      If (SheetExists(SHEETS_WITHOUT_DEFAULT_CELL_LOCK_SHEET_NAME, workbook.Sheets))
+        Dim sheet As Excel.Worksheet = workbook.Sheets(SHEETS_WITHOUT_DEFAULT_CELL_LOCK_SHEET_NAME)
         ToggleApplicationSilentMode(True)
         Try
           sheet.Delete()
@@ -123,16 +123,16 @@ Module CellLockingModule
   End Sub
 
   Private Function GetOrCreateSheetsWithoutDefaultCellLockSheet(ByVal workbook As Excel.Workbook) As Excel.Worksheet
-    If Not SheetExists(SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME, workbook.Sheets)
+    If Not SheetExists(SHEETS_WITHOUT_DEFAULT_CELL_LOCK_SHEET_NAME, workbook.Sheets)
       Return CreateSheetsWithoutDefaultCellLockSheet(workbook)
     End If
 
-    Return workbook.Sheets(SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME)
+    Return workbook.Sheets(SHEETS_WITHOUT_DEFAULT_CELL_LOCK_SHEET_NAME)
   End Function
 
   Private Function CreateSheetsWithoutDefaultCellLockSheet(ByVal workbook As Excel.Workbook) As Excel.Worksheet
     Dim sheet As Excel.Worksheet = workbook.Sheets.Add()
-    sheet.Name = SHEETS_WIHOUT_DEFAULT_CELL_LOCK_SHEET_NAME
+    sheet.Name = SHEETS_WITHOUT_DEFAULT_CELL_LOCK_SHEET_NAME
     sheet.Visible = Excel.XlSheetVisibility.xlSheetVeryHidden
     Return sheet
   End Function

@@ -2,7 +2,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 Module ChangeTrackerModule
     Private Const SHEET_NAME_COLUMN As Integer = 1
-    Private Const RANGE_COLMN As Integer = 2
+    Private Const RANGE_COLUMN As Integer = 2
     Private Const OLD_VALUE_COLUMN As Integer = 3
     Private Const NEW_VALUE_COLUMN As Integer = 4
     Private Const DATE_COLUMN As Integer = 5
@@ -61,7 +61,7 @@ Module ChangeTrackerModule
 
             Utils.FormatTableBody(wsChangeTracker.Cells(row, SHEET_NAME_COLUMN), $"{target.Worksheet.Name}:")
             ' Relative address, so "B3" is logged rather than "$B$3".
-            Utils.FormatTableBody(wsChangeTracker.Cells(row, RANGE_COLMN), target.Address(False, False))
+            Utils.FormatTableBody(wsChangeTracker.Cells(row, RANGE_COLUMN), target.Address(False, False))
             Utils.FormatTableBody(wsChangeTracker.Cells(row, OLD_VALUE_COLUMN), previousValue)
             Utils.FormatTableBody(wsChangeTracker.Cells(row, NEW_VALUE_COLUMN), target.Value)
             Utils.FormatTableBody(wsChangeTracker.Cells(row, DATE_COLUMN), now.ToShortDateString())
@@ -93,7 +93,7 @@ Module ChangeTrackerModule
         ' Create change tracker columns
         Utils.FormatTableHeader(wsChangeTracker.Cells(1, SHEET_NAME_COLUMN), "Sheet Name")
         ' Headers are rewritten on every logged change, not only when the sheet is created.
-        Utils.FormatTableHeader(wsChangeTracker.Cells(1, RANGE_COLMN), "Range")
+        Utils.FormatTableHeader(wsChangeTracker.Cells(1, RANGE_COLUMN), "Range")
         Utils.FormatTableHeader(wsChangeTracker.Cells(1, OLD_VALUE_COLUMN), "Old Value")
         Utils.FormatTableHeader(wsChangeTracker.Cells(1, NEW_VALUE_COLUMN), "New Value")
         Utils.FormatTableHeader(wsChangeTracker.Cells(1, DATE_COLUMN), "Date")

@@ -372,7 +372,7 @@ Partial Public Class DalmeVexRibbon
     ''' The Handles clause binds this method to CompareWorkbooksButton, so the method's own name
     ''' plays no part in wiring it.
     ''' </summary>
-    Private Sub CompareWorkbooksButaton_Click(sender As Object, e As RibbonControlEventArgs) Handles CompareWorkbooksButton.Click
+    Private Sub CompareWorkbooksButton_Click(sender As Object, e As RibbonControlEventArgs) Handles CompareWorkbooksButton.Click
         Try
             If HasAccess(sender) Then
                 Utils.ValidateIsWorkbookOpened()

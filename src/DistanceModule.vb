@@ -27,7 +27,7 @@ Module DistanceModule
                 geoLocation1 = GetGeoLocation(address)
             Else
                 Dim geoLocation2 As GeoLocation = GetGeoLocation(address)
-                Dim distance As Double = Math.Round(HarvesineDistance(geoLocation1, geoLocation2, settings.DistanceUnit), 2)
+                Dim distance As Double = Math.Round(HaversineDistance(geoLocation1, geoLocation2, settings.DistanceUnit), 2)
                 ' Written as, for example, "12.34 mile(s)".
                 targetRange.Value = $"{distance} {GetUnitName(settings.DistanceUnit)}(s)"
             End If
@@ -67,7 +67,7 @@ Module DistanceModule
     ''' Haversine great-circle distance. Points one degree of latitude apart on one meridian give
     ''' 6371.071 × 0.017453 ≈ 111.19 km.
     ''' </summary>
-    Private Function HarvesineDistance(geoLocation1 As GeoLocation, geoLocation2 As GeoLocation, Optional distanceUnit As DistanceUnit = DistanceUnit.KILOMETER) As Double
+    Private Function HaversineDistance(geoLocation1 As GeoLocation, geoLocation2 As GeoLocation, Optional distanceUnit As DistanceUnit = DistanceUnit.KILOMETER) As Double
         Dim earthRadius As Double = GetEarthRadius(distanceUnit)
         Dim lat1Rad = geoLocation1.Latitude * Math.PI / 180.0
         Dim lat2Rad = geoLocation2.Latitude * Math.PI / 180.0

@@ -50,7 +50,7 @@ Public Class FormulaModificationForm
         If String.IsNullOrWhiteSpace(InputTextBox.Text) OrElse
        MessageBox.Show($"This will overwrite your current input.{vbNewLine}{vbNewLine}Would you like to continue?",
                        Constants.WARNING_TITLE, MessageBoxButtons.OKCancel) = DialogResult.OK Then
-            Dim prompt = AICompletionModule.DecorateIAIPrompt(AIFormulaPromptTextBox.Text, AICompletionType.FORMULA)
+            Dim prompt = AICompletionModule.DecorateAIPrompt(AIFormulaPromptTextBox.Text, AICompletionType.FORMULA)
             Dim request = AICompletionModule.PerformAICompletionRequest(prompt, OpenAIRequestType.TEXT_COMPLETION)
             InputTextBox.Text = request.Trim()
         End If

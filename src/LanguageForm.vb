@@ -1,6 +1,6 @@
 ''' <summary>
-''' Asks for the language to translate into. The caller reads Langauge after the dialog returns
-''' OK.
+''' Asks for the language to translate into. The caller reads SelectedLanguage after the dialog
+''' returns OK.
 ''' </summary>
 Public Class LanguageForm
 
@@ -28,7 +28,7 @@ Public Class LanguageForm
     ''' <summary>
     ''' Nothing when no language is selected; OK stays disabled until one is.
     ''' </summary>
-    Public ReadOnly Property Langauge As Language
+    Public ReadOnly Property SelectedLanguage As Language
         Get
             Return CType(LanguageComboBox.SelectedItem, Language)
         End Get

@@ -66,8 +66,8 @@ Public Class MacroBuilderTests
         Assert.True(DalmeVex.AICompletionModule.IsCodeResponse("Function Total(a)"))
         Assert.False(DalmeVex.AICompletionModule.IsCodeResponse("Answer: 42"))
         Assert.Equal({"create a macro in VBA to sort", "create excel formula to sum A1:A3", "hello"},
-                     {DalmeVex.AICompletionModule.DecorateIAIPrompt("sort", DalmeVex.AICompletionType.MACRO),
-                      DalmeVex.AICompletionModule.DecorateIAIPrompt("sum A1:A3", DalmeVex.AICompletionType.FORMULA),
-                      DalmeVex.AICompletionModule.DecorateIAIPrompt("hello", DalmeVex.AICompletionType.TEXT)})
+                     {DalmeVex.AICompletionModule.DecorateAIPrompt("sort", DalmeVex.AICompletionType.MACRO),
+                      DalmeVex.AICompletionModule.DecorateAIPrompt("sum A1:A3", DalmeVex.AICompletionType.FORMULA),
+                      DalmeVex.AICompletionModule.DecorateAIPrompt("hello", DalmeVex.AICompletionType.TEXT)})
     End Sub
 End Class

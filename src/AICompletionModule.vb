@@ -222,8 +222,8 @@ Public Module AICompletionModule
             Exit Sub
         End If
 
-        Dim tableId As String = selectedCell.Value
-        Dim tableCsvData As String = PerformAICompletionRequest($"generate {tableId} in csv format with headers",
+        Dim tableDescription As String = selectedCell.Value
+        Dim tableCsvData As String = PerformAICompletionRequest($"generate {tableDescription} in csv format with headers",
                                                                 OpenAIRequestType.TEXT_COMPLETION)
         ' Commas inside a quoted field are escaped, so the field stays one cell, and then all double
         ' quotes are removed before the text is split into cells.
@@ -351,9 +351,9 @@ Public Module AICompletionModule
         request.Headers.Add(HttpRequestHeader.Authorization, $"Bearer {Utils.Decrypt(Constants.OPEN_AI_TOKEN)}")
 
         Try
-            Dim arrSample As Byte() = Encoding.UTF8.GetBytes(JsonConvert.SerializeObject(openAIRequest))
-            Using response As Stream = request.GetRequestStream()
-                response.Write(arrSample, 0, arrSample.Length)
+            Dim requestBytes As Byte() = Encoding.UTF8.GetBytes(JsonConvert.SerializeObject(openAIRequest))
+            Using requestStream As Stream = request.GetRequestStream()
+                requestStream.Write(requestBytes, 0, requestBytes.Length)
             End Using
 
             ' An error status makes GetResponse throw a WebException, which the Catch below wraps

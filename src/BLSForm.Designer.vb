@@ -47,11 +47,11 @@ Partial Class BLSForm
         Me.ItemComboBox = New System.Windows.Forms.ComboBox()
         Me.SeasonalComboBox = New System.Windows.Forms.ComboBox()
         Me.SeasonalLabel = New System.Windows.Forms.Label()
-        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.BLSTypePanel = New System.Windows.Forms.Panel()
         Me.TimeFrameGroupBox.SuspendLayout()
         Me.EmploymentGroupBox.SuspendLayout()
         Me.CPIGroupBox.SuspendLayout()
-        Me.Panel1.SuspendLayout()
+        Me.BLSTypePanel.SuspendLayout()
         Me.SuspendLayout()
         '
         'MeasureLabel
@@ -313,20 +313,20 @@ Partial Class BLSForm
         Me.SeasonalLabel.TabIndex = 4
         Me.SeasonalLabel.Text = "Seasonal"
         '
-        'Panel1
+        'BLSTypePanel
         '
-        Me.Panel1.Controls.Add(Me.EmploymentGroupBox)
-        Me.Panel1.Location = New System.Drawing.Point(10, 64)
-        Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(271, 121)
-        Me.Panel1.TabIndex = 16
+        Me.BLSTypePanel.Controls.Add(Me.EmploymentGroupBox)
+        Me.BLSTypePanel.Location = New System.Drawing.Point(10, 64)
+        Me.BLSTypePanel.Name = "BLSTypePanel"
+        Me.BLSTypePanel.Size = New System.Drawing.Size(271, 121)
+        Me.BLSTypePanel.TabIndex = 16
         '
         'BLSForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(560, 358)
-        Me.Controls.Add(Me.Panel1)
+        Me.Controls.Add(Me.BLSTypePanel)
         Me.Controls.Add(Me.CPIGroupBox)
         Me.Controls.Add(Me.TimeFrameGroupBox)
         Me.Controls.Add(Me.SeasonalComboBox)
@@ -344,7 +344,7 @@ Partial Class BLSForm
         Me.EmploymentGroupBox.PerformLayout()
         Me.CPIGroupBox.ResumeLayout(False)
         Me.CPIGroupBox.PerformLayout()
-        Me.Panel1.ResumeLayout(False)
+        Me.BLSTypePanel.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -373,6 +373,6 @@ Partial Class BLSForm
     Friend WithEvents SeasonalLabel As Windows.Forms.Label
     Friend WithEvents PeriodicityComboBox As Windows.Forms.ComboBox
     Friend WithEvents ItemComboBox As Windows.Forms.ComboBox
-    Friend WithEvents Panel1 As Windows.Forms.Panel
+    Friend WithEvents BLSTypePanel As Windows.Forms.Panel
     Friend WithEvents TimeFrameErrorLabel As Windows.Forms.Label
 End Class

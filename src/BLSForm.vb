@@ -65,7 +65,7 @@ Public Class BLSForm
         Me.ShowOrHideTimeFrameErrorLabel()
     End Sub
 
-    Private Sub EmploymentForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub BLSForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' With ShowUpDown only the month and year are edited, and the day keeps its initial value.
         StartDateTimePicker.CustomFormat = "MM/yyyy"
         StartDateTimePicker.ShowUpDown = True
@@ -88,15 +88,15 @@ Public Class BLSForm
 
     Private Sub BLSType_Change(sender As Object, e As EventArgs) Handles CPIRadioButton.CheckedChanged, EmploymentRadioButton.CheckedChanged
         If EmploymentRadioButton.Checked Then
-            Panel1.Controls.Add(EmploymentGroupBox)
-            Panel1.Controls.Remove(CPIGroupBox)
+            BLSTypePanel.Controls.Add(EmploymentGroupBox)
+            BLSTypePanel.Controls.Remove(CPIGroupBox)
         Else
-            Panel1.Controls.Add(CPIGroupBox)
-            Panel1.Controls.Remove(EmploymentGroupBox)
+            BLSTypePanel.Controls.Add(CPIGroupBox)
+            BLSTypePanel.Controls.Remove(EmploymentGroupBox)
         End If
         ' After the swap the panel holds exactly one group box. It keeps its old form coordinates,
         ' for example CPI at 388,320, so it is moved to the panel origin.
-        Panel1.Controls(0).Location = New Point(0, 0)
+        BLSTypePanel.Controls(0).Location = New Point(0, 0)
 
         EmploymentGroupBox.Enabled = EmploymentRadioButton.Checked
         EmploymentGroupBox.Visible = EmploymentRadioButton.Checked

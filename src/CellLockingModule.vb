@@ -114,10 +114,10 @@ Module CellLockingModule
     Else
       Dim sheet As Excel.Worksheet = GetOrCreateSheetsWithoutDefaultCellLockSheet(workbook)
       sheet.Cells.ClearContents()
-      Dim iterator As Integer = 1
+      Dim row As Integer = 1
       For Each sheetWithoutDefaultCellLock As Excel.Worksheet In sheetsWithoutDefaultCellLock
-        sheet.Cells(iterator, SHEET_NAME_COLUMN) = sheetWithoutDefaultCellLock.Name
-        iterator += 1
+        sheet.Cells(row, SHEET_NAME_COLUMN) = sheetWithoutDefaultCellLock.Name
+        row += 1
       Next
     End If
   End Sub

@@ -24,7 +24,7 @@ Module ChangeTrackerModule
             AddHandler application.SheetChange, AddressOf SheetChange
         End If
         changeTrackerEnabled = enable
-        Globals.Ribbons.Ribbon1.ChangeTrackerButton.Image = IIf(enable, My.Resources.Change_Tracker_On, My.Resources.Change_Tracker_Off)
+        Globals.Ribbons.DalmeVexRibbon.ChangeTrackerButton.Image = IIf(enable, My.Resources.Change_Tracker_On, My.Resources.Change_Tracker_Off)
     End Sub
     Private Sub SelectionChange(ByVal sh As Object, ByVal target As Excel.Range)
         ' Only single-cell selections outside the tracker sheet are armed, so multi-cell edits are

@@ -215,7 +215,7 @@ Module CleanerModule
     End Sub
 
     Public Sub PopulateCleanerMenuWithOptions()
-        Dim menuItems As IList(Of Microsoft.Office.Tools.Ribbon.RibbonControl) = Globals.Ribbons.Ribbon1.CleanerMenu.Items
+        Dim menuItems As IList(Of Microsoft.Office.Tools.Ribbon.RibbonControl) = Globals.Ribbons.DalmeVexRibbon.CleanerMenu.Items
         Dim index As Integer = 0
         For Each cleanerOption As CleanOption In CleanOption.GetItems()
             ' Options are inserted from position 0 in GetItems order, so they appear ahead of any
@@ -226,7 +226,7 @@ Module CleanerModule
     End Sub
 
     Private Function CreateCleanerOptionButton(cleanerOption As CleanOption) As Microsoft.Office.Tools.Ribbon.RibbonButton
-        Dim menuButton As Microsoft.Office.Tools.Ribbon.RibbonButton = Utils.CreateMenuButton(cleanerOption.Label, AddressOf Globals.Ribbons.Ribbon1.CleanerOptionButton_Click)
+        Dim menuButton As Microsoft.Office.Tools.Ribbon.RibbonButton = Utils.CreateMenuButton(cleanerOption.Label, AddressOf Globals.Ribbons.DalmeVexRibbon.CleanerOptionButton_Click)
         menuButton.Image = cleanerOption.Image
         ' PerformSingleCleanOption reads the option back from Tag.
         menuButton.Tag = cleanerOption

@@ -13,14 +13,14 @@ Module DistanceModule
 
     Sub CalculateDistance()
         Dim settings As MapSettings = MainSettings.MapSettings
-        Dim addressesToCache As List(Of Tuple(Of String, Range)) = GetAddressesWithOutputCell(Globals.ThisAddIn.Application.Selection)
-        If addressesToCache.Count = 0 Then
+        Dim addressesWithOutputCell As List(Of Tuple(Of String, Range)) = GetAddressesWithOutputCell(Globals.ThisAddIn.Application.Selection)
+        If addressesWithOutputCell.Count = 0 Then
             MessageBox.Show("Please select range with data", WARNING_TITLE)
             Exit Sub
         End If
         ' The first address is the origin, and its output cell is never written.
         Dim geoLocation1 As GeoLocation = Nothing
-        For Each addressWithOutputCell As Tuple(Of String, Range) In addressesToCache
+        For Each addressWithOutputCell As Tuple(Of String, Range) In addressesWithOutputCell
             Dim address As String = addressWithOutputCell.Item1
             Dim targetRange As Range = addressWithOutputCell.Item2
             If geoLocation1 Is Nothing Then
@@ -41,18 +41,18 @@ Module DistanceModule
     Private Function GetAddressesWithOutputCell(selectedRange As Range) As List(Of Tuple(Of String, Range))
         Dim horizontal As Boolean = IsHorizontalSelection(selectedRange)
         Dim rows As Integer = GetRowsCount(selectedRange, horizontal)
-        Dim labelsColumn As Integer = GetLocationColumn(GetColumnsCount(selectedRange, horizontal))
-        Dim outputColumn As Integer = labelsColumn + 1
+        Dim locationColumn As Integer = GetLocationColumn(GetColumnsCount(selectedRange, horizontal))
+        Dim outputColumn As Integer = locationColumn + 1
         Dim addressesWithOutputCell As New List(Of Tuple(Of String, Range))
         Dim outputRange As Range = Nothing
         For row As Integer = 1 To rows
-            Dim label As String = GetRange(selectedRange, row, labelsColumn, horizontal).Value()
-            If Not String.IsNullOrWhiteSpace(label) Then
+            Dim address As String = GetRange(selectedRange, row, locationColumn, horizontal).Value()
+            If Not String.IsNullOrWhiteSpace(address) Then
                 Dim outputCell As Range = GetRange(selectedRange, row, outputColumn, horizontal)
                 If row > 1 Then
                     Union(outputRange, outputCell)
                 End If
-                addressesWithOutputCell.Add(New Tuple(Of String, Range)(label, outputCell))
+                addressesWithOutputCell.Add(New Tuple(Of String, Range)(address, outputCell))
             End If
         Next
         ' Declining the overwrite returns an empty list, so the caller shows the "select range"

@@ -51,8 +51,8 @@ Public Class FormulaModificationForm
        MessageBox.Show($"This will overwrite your current input.{vbNewLine}{vbNewLine}Would you like to continue?",
                        Constants.WARNING_TITLE, MessageBoxButtons.OKCancel) = DialogResult.OK Then
             Dim prompt = AICompletionModule.DecorateAIPrompt(AIFormulaPromptTextBox.Text, AICompletionType.FORMULA)
-            Dim request = AICompletionModule.PerformAICompletionRequest(prompt, OpenAIRequestType.TEXT_COMPLETION)
-            InputTextBox.Text = request.Trim()
+            Dim response = AICompletionModule.PerformAICompletionRequest(prompt, OpenAIRequestType.TEXT_COMPLETION)
+            InputTextBox.Text = response.Trim()
         End If
     End Sub
 

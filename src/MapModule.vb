@@ -20,13 +20,13 @@ Module MapModule
         Dim horizontal As Boolean = IsHorizontalSelection(selectedRange)
         Dim rows As Integer = GetRowsCount(selectedRange, horizontal)
         Dim columns As Integer = GetColumnsCount(selectedRange, horizontal)
-        Dim labelsColumn As Integer = GetLocationColumn(columns)
+        Dim locationColumn As Integer = GetLocationColumn(columns)
         ' Starts as Nothing so the first generated label is "S".
         Dim markerLabel As String = Nothing
         Dim markerColor As String = Nothing
         Dim markersUrl As String = String.Empty
         For row As Integer = 1 To rows
-            Dim markerLocation As String = GetRange(selectedRange, row, labelsColumn, horizontal).Value()
+            Dim markerLocation As String = GetRange(selectedRange, row, locationColumn, horizontal).Value()
             If Not String.IsNullOrWhiteSpace(markerLocation) Then
                 If columns = 1 Then
                     markerLabel = GetNextLabel(markerLabel)

@@ -11,12 +11,12 @@ Module OCRModule
     Public Sub PerformOCR()
         Dim localSourceFileDialog = New OpenFileDialog()
         If localSourceFileDialog.ShowDialog() = DialogResult.OK Then
-            ROCR(localSourceFileDialog.FileName)
+            PerformOCRRequest(localSourceFileDialog.FileName)
 
         End If
     End Sub
 
-    Private Sub ROCR(filePath As String)
+    Private Sub PerformOCRRequest(filePath As String)
         Dim username As String = Decrypt(OCR_USERNAME_KEY)
         Dim licenseCode As String = Decrypt(OCR_LICENSE_CODE)
 
@@ -24,16 +24,16 @@ Module OCRModule
         request.Method = "POST"
         request.Headers.Add(HttpRequestHeader.Authorization, $"Basic {Convert.ToBase64String(Encoding.Default.GetBytes($"{username}:{licenseCode}"))}")
         Try
-            Dim pdfBytes As Byte() = File.ReadAllBytes(filePath)
+            Dim fileBytes As Byte() = File.ReadAllBytes(filePath)
             Using requestStream As Stream = request.GetRequestStream()
-                requestStream.Write(pdfBytes, 0, pdfBytes.Length)
+                requestStream.Write(fileBytes, 0, fileBytes.Length)
             End Using
 
-            Dim responseParsed As String
+            Dim responseJson As String
             Using response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse), streamReader As New StreamReader(response.GetResponseStream())
-                responseParsed = streamReader.ReadToEnd()
+                responseJson = streamReader.ReadToEnd()
             End Using
-            Dim ocrResponse As OCRResponse = JsonConvert.DeserializeObject(Of OCRResponse)(responseParsed)
+            Dim ocrResponse As OCRResponse = JsonConvert.DeserializeObject(Of OCRResponse)(responseJson)
             CopyOCRFromExcelFile(ocrResponse)
         Catch webEx As WebException
             Throw New Exception($"Failed to perform OCR.{vbCrLf}Reason: {webEx.Message}")

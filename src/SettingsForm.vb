@@ -111,7 +111,7 @@ Public Class SettingsForm
         End If
     End Sub
 
-    Private Sub FunctionalityListBox_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles FunctionalitiesDataGridView.CellValueChanged
+    Private Sub FunctionalitiesDataGridView_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles FunctionalitiesDataGridView.CellValueChanged
         ' A negative row index means a header cell, so those events are ignored.
         If (e.RowIndex >= 0) AndAlso (e.ColumnIndex = FUNCTIONALITY_HIDDEN_COLUMN_INDEX) AndAlso FunctionalitiesDataGridView.Rows.Count > 0 Then
             Dim changedRow As DataGridViewRow = FunctionalitiesDataGridView.Rows(e.RowIndex)
@@ -191,7 +191,7 @@ Public Class SettingsForm
     End Function
 
     Private Sub ShowOrHideFunctionalities(ribbonSettings As RibbonSettings)
-        For Each currentGroup As RibbonGroup In Globals.Ribbons.Ribbon1.DalmeVexTab.Groups
+        For Each currentGroup As RibbonGroup In Globals.Ribbons.DalmeVexRibbon.DalmeVexTab.Groups
             For Each ribbonItem As RibbonControl In currentGroup.Items
                 ' Only ribbon items with a non-empty Tag get a row. That Tag is the key used in
                 ' FunctionalityHidden.
@@ -214,7 +214,7 @@ Public Class SettingsForm
     End Sub
 
     Private Function GetSettingsTab(functionality As RibbonControl) As TabPage
-        Dim dalmeVexRibbon As DalmeVexRibbon = Globals.Ribbons.Ribbon1
+        Dim dalmeVexRibbon As DalmeVexRibbon = Globals.Ribbons.DalmeVexRibbon
         If functionality Is dalmeVexRibbon.CreateMapButton OrElse functionality Is dalmeVexRibbon.MeasureDistanceButton Then
             Return MapTabPage
         ElseIf functionality Is dalmeVexRibbon.CleanerMenu Then

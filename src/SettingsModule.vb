@@ -48,7 +48,7 @@ Module SettingsModule
 
     Public Sub ShowOrHideFunctionalities(ribbonSettings As RibbonSettings)
         With ribbonSettings
-            For Each ribbonGroup As Microsoft.Office.Tools.Ribbon.RibbonGroup In Globals.Ribbons.Ribbon1.DalmeVexTab.Groups
+            For Each ribbonGroup As Microsoft.Office.Tools.Ribbon.RibbonGroup In Globals.Ribbons.DalmeVexRibbon.DalmeVexTab.Groups
                 For Each ribbonControl As Microsoft.Office.Tools.Ribbon.RibbonControl In ribbonGroup.Items
                     If Not String.IsNullOrEmpty(ribbonControl.Tag) Then
                         ribbonControl.Visible = Not IsFunctionalityHidden(.FunctionalityHidden, ribbonControl.Tag)

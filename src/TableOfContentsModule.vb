@@ -40,8 +40,8 @@ Module TableOfContentsModule
                 ' Moves the next sheet's block one row below the deepest row any column reached
                 ' for the previous sheet. For example, if links ended at row 9 and tables at row
                 ' 6, the next sheet starts at row 10.
-                For Each column As Integer In columnNameRowNumber.Values
-                    lastRow = Math.Max(lastRow, column + 1)
+                For Each row As Integer In columnNameRowNumber.Values
+                    lastRow = Math.Max(lastRow, row + 1)
                 Next
 
                 ' Each sheet's columns restart at lastRow. This only works after the loop above
@@ -142,12 +142,10 @@ Module TableOfContentsModule
                     If Not nameRange.Name.EndsWith(Constants.PRINT_AREA_NAMED_RANGE_IDENTIFIER) Then
                         ' Names whose parent is a worksheet were already listed under their sheet.
                         If Not TypeOf nameRange.Parent Is Worksheet Then
-                            ' Here columnNumber holds the row and rowNumber holds the column.
-                            ' Cells takes the row first. The key is new in the dictionary, so the
-                            ' list starts at row 3.
-                            Dim columnNumber As Integer = UpdateAndGetRow("Workbook named ranges", columnNameRowNumber, 3)
-                            Dim rowNumber As Integer = UpdateAndGetColumn("Workbook named ranges", columnNameColumnNumber, tableOfContentsSheet, workbookNamedRangeColumn)
-                            Dim referenceCell As Range = tableOfContentsSheet.Cells(columnNumber, rowNumber)
+                            ' The key is new in the dictionary, so the list starts at row 3.
+                            Dim rowNumber As Integer = UpdateAndGetRow("Workbook named ranges", columnNameRowNumber, 3)
+                            Dim column As Integer = UpdateAndGetColumn("Workbook named ranges", columnNameColumnNumber, tableOfContentsSheet, workbookNamedRangeColumn)
+                            Dim referenceCell As Range = tableOfContentsSheet.Cells(rowNumber, column)
                             referenceCell.Value = nameRange.Name
                             tableOfContentsSheet.Hyperlinks.Add(referenceCell, "", nameRange.RefersTo)
                         End If

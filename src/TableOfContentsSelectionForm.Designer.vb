@@ -22,8 +22,8 @@ Partial Class TableOfContentsSelectionForm
     'Non o modifique co editor de código.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Label1 = New System.Windows.Forms.Label()
-        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.SelectContentLabel = New System.Windows.Forms.Label()
+        Me.ObjectsGroupBox = New System.Windows.Forms.GroupBox()
         Me.NamedRangeCheckBox = New System.Windows.Forms.CheckBox()
         Me.SheetCheckBox = New System.Windows.Forms.CheckBox()
         Me.LinkCheckBox = New System.Windows.Forms.CheckBox()
@@ -32,33 +32,33 @@ Partial Class TableOfContentsSelectionForm
         Me.PictureCheckBox = New System.Windows.Forms.CheckBox()
         Me.CommentCheckBox = New System.Windows.Forms.CheckBox()
         Me.OKButton = New System.Windows.Forms.Button()
-        Me.GroupBox1.SuspendLayout()
+        Me.ObjectsGroupBox.SuspendLayout()
         Me.SuspendLayout()
         '
-        'Label1
+        'SelectContentLabel
         '
-        Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(12, 9)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(257, 13)
-        Me.Label1.TabIndex = 0
-        Me.Label1.Text = "Please select the content you want to get in the TOC"
+        Me.SelectContentLabel.AutoSize = True
+        Me.SelectContentLabel.Location = New System.Drawing.Point(12, 9)
+        Me.SelectContentLabel.Name = "SelectContentLabel"
+        Me.SelectContentLabel.Size = New System.Drawing.Size(257, 13)
+        Me.SelectContentLabel.TabIndex = 0
+        Me.SelectContentLabel.Text = "Please select the content you want to get in the TOC"
         '
-        'GroupBox1
+        'ObjectsGroupBox
         '
-        Me.GroupBox1.Controls.Add(Me.NamedRangeCheckBox)
-        Me.GroupBox1.Controls.Add(Me.SheetCheckBox)
-        Me.GroupBox1.Controls.Add(Me.LinkCheckBox)
-        Me.GroupBox1.Controls.Add(Me.TableCheckBox)
-        Me.GroupBox1.Controls.Add(Me.TextBoxCheckBox)
-        Me.GroupBox1.Controls.Add(Me.PictureCheckBox)
-        Me.GroupBox1.Controls.Add(Me.CommentCheckBox)
-        Me.GroupBox1.Location = New System.Drawing.Point(26, 34)
-        Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.Size = New System.Drawing.Size(200, 191)
-        Me.GroupBox1.TabIndex = 1
-        Me.GroupBox1.TabStop = False
-        Me.GroupBox1.Text = "Objects Selection"
+        Me.ObjectsGroupBox.Controls.Add(Me.NamedRangeCheckBox)
+        Me.ObjectsGroupBox.Controls.Add(Me.SheetCheckBox)
+        Me.ObjectsGroupBox.Controls.Add(Me.LinkCheckBox)
+        Me.ObjectsGroupBox.Controls.Add(Me.TableCheckBox)
+        Me.ObjectsGroupBox.Controls.Add(Me.TextBoxCheckBox)
+        Me.ObjectsGroupBox.Controls.Add(Me.PictureCheckBox)
+        Me.ObjectsGroupBox.Controls.Add(Me.CommentCheckBox)
+        Me.ObjectsGroupBox.Location = New System.Drawing.Point(26, 34)
+        Me.ObjectsGroupBox.Name = "ObjectsGroupBox"
+        Me.ObjectsGroupBox.Size = New System.Drawing.Size(200, 191)
+        Me.ObjectsGroupBox.TabIndex = 1
+        Me.ObjectsGroupBox.TabStop = False
+        Me.ObjectsGroupBox.Text = "Objects Selection"
         '
         'NamedRangeCheckBox
         '
@@ -145,21 +145,21 @@ Partial Class TableOfContentsSelectionForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(280, 277)
         Me.Controls.Add(Me.OKButton)
-        Me.Controls.Add(Me.GroupBox1)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.ObjectsGroupBox)
+        Me.Controls.Add(Me.SelectContentLabel)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "TOCSelectionForm"
         Me.Text = "TOC Selection"
-        Me.GroupBox1.ResumeLayout(False)
-        Me.GroupBox1.PerformLayout()
+        Me.ObjectsGroupBox.ResumeLayout(False)
+        Me.ObjectsGroupBox.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
 
-    Friend WithEvents Label1 As Label
-    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents SelectContentLabel As Label
+    Friend WithEvents ObjectsGroupBox As GroupBox
     Friend WithEvents LinkCheckBox As CheckBox
     Friend WithEvents TableCheckBox As CheckBox
     Friend WithEvents TextBoxCheckBox As CheckBox

@@ -5,7 +5,7 @@ Friend NotInheritable Class ThisRibbonCollection
     Inherits Microsoft.Office.Tools.Ribbon.RibbonCollectionBase
 
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>
-    Friend ReadOnly Property Ribbon1() As DalmeVexRibbon
+    Friend ReadOnly Property DalmeVexRibbon() As DalmeVexRibbon
         Get
             ' Looks up the DalmeVexRibbon instance held by this collection.
             Return Me.GetRibbon(Of DalmeVexRibbon)()

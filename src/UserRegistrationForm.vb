@@ -81,14 +81,14 @@ Public Class UserRegistrationForm
     End Sub
 
     ' Text changed in a mandatory text box
-    Private Sub MandatoryCheckBoxTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EmailTextBox.TextChanged,
+    Private Sub MandatoryTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EmailTextBox.TextChanged,
         FirstNameTextBox.TextChanged, LastNameTextBox.TextChanged, PasswordTextBox.TextChanged
         ' Enable or disable the Register button based on user input
         EnableOrDisableRegisterButton()
     End Sub
 
     ' Validate the phone number
-    Private Sub PhoneNumberTextBox_KeyDown(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles PhoneNumberTextBox.KeyPress
+    Private Sub PhoneNumberTextBox_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles PhoneNumberTextBox.KeyPress
         ' Control characters pass so Backspace still works in the box.
         If Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then
             ' Inform other event handlers that this key press has been handled and that they shouldn't do further processing on it.

@@ -33,7 +33,7 @@ Module UserStatisticsModule
         Timer.Start()
     End Sub
 
-    Private Sub SaveUserStatisticsToDatabase(ByVal myObject As Object, ByVal e As EventArgs) Handles Timer.Tick
+    Private Sub SaveUserStatisticsToDatabase(ByVal sender As Object, ByVal e As EventArgs) Handles Timer.Tick
         SaveUserStatisticsToDatabaseAsync()
     End Sub
 

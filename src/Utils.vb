@@ -235,8 +235,8 @@ Public Module Utils
     End Function
 
     Public Function CreateMenuButton(label As String, clickHandler As Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler) As Microsoft.Office.Tools.Ribbon.RibbonButton
-        ' The button comes from Ribbon1's factory. The caller must place it on a menu or group.
-        Dim ribbonButton As Microsoft.Office.Tools.Ribbon.RibbonButton = Globals.Ribbons.Ribbon1.Factory.CreateRibbonButton
+        ' The button comes from the ribbon's factory. The caller must place it on a menu or group.
+        Dim ribbonButton As Microsoft.Office.Tools.Ribbon.RibbonButton = Globals.Ribbons.DalmeVexRibbon.Factory.CreateRibbonButton
         With ribbonButton
             .Label = label
             AddHandler .Click, clickHandler

@@ -5,7 +5,7 @@ Public Class WelcomeForm
 
     End Sub
 
-    Private Sub SignInButton_Click(sender As Object, e As EventArgs) Handles SignUpButton.Click
+    Private Sub SignUpButton_Click(sender As Object, e As EventArgs) Handles SignUpButton.Click
         Me.Hide()
         ' Hidden while registration runs; shown again if the user backs out.
         Dim registered = UserModule.ShowUserRegistrationForm()

@@ -172,24 +172,24 @@ Module WorkbookComparisonModule
     End Function
 
     Private Function CompareWorksheets(
-          firstWorksheetSheet As Worksheet, secondWorksheetSheet As Worksheet) As HashSet(Of CellDifference)
+          firstWorksheet As Worksheet, secondWorksheet As Worksheet) As HashSet(Of CellDifference)
         Dim cellDifferences As New HashSet(Of CellDifference)
         ' Union only accepts ranges on the same sheet. The second sheet's used-range address is
         ' therefore resolved on the first sheet, which adds cells that are used only in the second
         ' sheet.
-        For Each usedRange As Range In Globals.ThisAddIn.Application.Union(firstWorksheetSheet.UsedRange, firstWorksheetSheet.Range(secondWorksheetSheet.UsedRange.Address))
+        For Each usedRange As Range In Globals.ThisAddIn.Application.Union(firstWorksheet.UsedRange, firstWorksheet.Range(secondWorksheet.UsedRange.Address))
             Dim firstCell = usedRange
             ' Cells are paired by address, so sheets with different names are compared position by
             ' position.
-            Dim secondWorkbookRange = secondWorksheetSheet.Range(firstCell.Address)
+            Dim secondCell = secondWorksheet.Range(firstCell.Address)
             ' Only cell values are compared. Formulas and formatting that give the same value
             ' count as equal. Compared as text, so a number against a word is a difference rather
             ' than a failed conversion.
-            If (CStr(firstCell.Value) <> CStr(secondWorkbookRange.Value)) Then
+            If (CStr(firstCell.Value) <> CStr(secondCell.Value)) Then
                 cellDifferences.Add(New CellDifference() With
                                     {
                                         .FirstCell = firstCell,
-                                        .SecondCell = secondWorkbookRange
+                                        .SecondCell = secondCell
                                     })
             End If
         Next

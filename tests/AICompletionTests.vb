@@ -142,11 +142,11 @@ Public Class AICompletionTests
                         IO.File.AppendAllText("/tmp/seen.txt", String.Join("|", seen) & vbLf)
                     End Sub
         sheet.Range("A3").Select()
-        build(Sub() DalmeVex.AICompletionModule.ShowAIFormulaBuilder(DalmeVex.Globals.Ribbons.Ribbon1.AIFormulaBuilderButton), "sum A1:A2")
+        build(Sub() DalmeVex.AICompletionModule.ShowAIFormulaBuilder(DalmeVex.Globals.Ribbons.DalmeVexRibbon.AIFormulaBuilderButton), "sum A1:A2")
         Assert.Equal("=SUM(A1:A2)", sheet.Range("A3").Formula)
         Assert.Equal("5", Shown(sheet, "A3"))
         sheet.Range("B1").Select()
-        build(Sub() DalmeVex.AICompletionModule.ShowAITextBuilder(DalmeVex.Globals.Ribbons.Ribbon1.AICustomInputButton), "a short greeting")
+        build(Sub() DalmeVex.AICompletionModule.ShowAITextBuilder(DalmeVex.Globals.Ribbons.DalmeVexRibbon.AICustomInputButton), "a short greeting")
         Assert.Equal("Answer: a short greeting", Shown(sheet, "B1"))
         sheet.Parent.Close(False)
     End Sub

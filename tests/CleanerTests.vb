@@ -25,7 +25,7 @@ Public Class CleanerTests
             For Each answer In answers
                 dialogs.AnswerMessage(answer)
             Next
-            Dim button = DalmeVex.Globals.Ribbons.Ribbon1.CleanerMenu.Items.OfType(Of RibbonButton)().Single(Function(item) item.Label = label)
+            Dim button = DalmeVex.Globals.Ribbons.DalmeVexRibbon.CleanerMenu.Items.OfType(Of RibbonButton)().Single(Function(item) item.Label = label)
             DalmeVex.CleanerModule.PerformSingleCleanOption(button)
             Return dialogs.Seen
         End Using

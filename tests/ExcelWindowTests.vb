@@ -10,7 +10,7 @@ Public Class ExcelWindowTests
 
     <Fact>
     Public Sub TheWindowShowsTheRibbonInStepWithTheAddInAndTheActiveSheetsValues()
-        Dim magicWand = DalmeVex.Globals.Ribbons.Ribbon1.MagicWandButton
+        Dim magicWand = DalmeVex.Globals.Ribbons.DalmeVexRibbon.MagicWandButton
         Using window As New ExcelWindow(fixture.Excel)
             window.ShowRibbons()
             Dim ribbon = CType(window.Controls("Ribbon"), ToolStrip)

@@ -66,7 +66,7 @@ Public Class LinkUpdateTests
         Users.SignIn(DalmeVex.SubscriptionId.LIGHT)
         Using dialogs As New Dialogs
             dialogs.AnswerFile(report)
-            DalmeVex.Globals.Ribbons.Ribbon1.UpdateWordLinksButton.PerformClick()
+            DalmeVex.Globals.Ribbons.DalmeVexRibbon.UpdateWordLinksButton.PerformClick()
             Assert.Contains("Word update finished", dialogs.Seen)
         End Using
         Dim xml = MainXml(report)

@@ -32,7 +32,7 @@ Public Class MacroBuilderTests
                     form.InputTextBox.Text = "Greet"
                     form.OkButton.PerformClick()
                 End Sub)
-            DalmeVex.AICompletionModule.ShowAIMacroBuilder(DalmeVex.Globals.Ribbons.Ribbon1.AIMacroBuilderButton)
+            DalmeVex.AICompletionModule.ShowAIMacroBuilder(DalmeVex.Globals.Ribbons.DalmeVexRibbon.AIMacroBuilderButton)
         End Using
         Dim completions = workbook.VBProject.VBComponents.Cast(Of VBComponent)().Single(Function(component) component.Name = "CodeCompletions")
         Assert.Contains("Sub SayHelloWorld()", completions.CodeModule.Text)
@@ -51,7 +51,7 @@ Public Class MacroBuilderTests
                     paramsOnly = form.TestCodeButton.Enabled OrElse form.CreateCodeRunButtonButton.Enabled
                     form.Close()
                 End Sub)
-            DalmeVex.AICompletionModule.ShowAIMacroBuilder(DalmeVex.Globals.Ribbons.Ribbon1.AIMacroBuilderButton)
+            DalmeVex.AICompletionModule.ShowAIMacroBuilder(DalmeVex.Globals.Ribbons.DalmeVexRibbon.AIMacroBuilderButton)
         End Using
         Assert.Contains("Sub SayHelloWorld1()", completions.CodeModule.Text)
         Assert.Equal("Ran macro SayHelloWorld1", fixture.Excel.StatusBar)

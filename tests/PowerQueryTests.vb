@@ -12,7 +12,7 @@ Public Class PowerQueryTests
 
     ''' <summary>Opens the Power Query window as its ribbon button does, once it has listed the snapshots.</summary>
     Private Shared Function OpenForm() As DalmeVex.PowerQueryForm
-        DalmeVex.PowerQueryModule.OpenPowerQueryForm(DalmeVex.Globals.Ribbons.Ribbon1.PowerQueryButton)
+        DalmeVex.PowerQueryModule.OpenPowerQueryForm(DalmeVex.Globals.Ribbons.DalmeVexRibbon.PowerQueryButton)
         Dim form = System.Windows.Forms.Application.OpenForms.OfType(Of DalmeVex.PowerQueryForm)().Single()
         Dialogs.WaitUntil(Function() form.SavedPowerQueriesListBox.Items.Count > 0)
         Return form
@@ -44,7 +44,7 @@ Public Class PowerQueryTests
         End Using
         Dim workbook = OpenSample(fixture.Excel)
         Dim sales As Worksheet = workbook.Sheets("Sales")
-        DalmeVex.PowerQueryModule.OpenPowerQueryForm(DalmeVex.Globals.Ribbons.Ribbon1.PowerQueryButton)
+        DalmeVex.PowerQueryModule.OpenPowerQueryForm(DalmeVex.Globals.Ribbons.DalmeVexRibbon.PowerQueryButton)
         Dim form = System.Windows.Forms.Application.OpenForms.OfType(Of DalmeVex.PowerQueryForm)().Single()
         form.PowerQueryNameTextBox.Text = "Prices"
         Assert.Equal({"Power query 'Prices' created"}, SelectRange(form.CreatePowerQueryButton, sales.Range("A1:B3")))

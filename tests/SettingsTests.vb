@@ -10,7 +10,7 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub SettingsAreSavedAndAppliedAndHidingARibbonItemHidesIt()
-        Dim ribbon = DalmeVex.Globals.Ribbons.Ribbon1
+        Dim ribbon = DalmeVex.Globals.Ribbons.DalmeVexRibbon
         Dim generalEnabled As Boolean = True
         Users.SignIn(DalmeVex.SubscriptionId.LIGHT)
         Using dialogs As New Dialogs
@@ -56,7 +56,7 @@ Public Class SettingsTests
                     tab = form.SettingsTabControl.SelectedTab.Name
                     form.Close()
                 End Sub)
-            DalmeVex.Globals.Ribbons.Ribbon1.CleanerSettingsButton.PerformClick()
+            DalmeVex.Globals.Ribbons.DalmeVexRibbon.CleanerSettingsButton.PerformClick()
         End Using
         Assert.Equal("CleanerTabPage", tab)
     End Sub

@@ -11,7 +11,7 @@ Public Class StartUpTests
     <Fact>
     Public Sub StartUpFillsTheCleanerMenuLoadsSettingsRegistersUDFsAndWelcomesANewUser()
         Assert.Equal({"WelcomeForm"}, fixture.StartDialogs)
-        Dim cleanerLabels = DalmeVex.Globals.Ribbons.Ribbon1.CleanerMenu.Items.Select(Function(item) item.Label)
+        Dim cleanerLabels = DalmeVex.Globals.Ribbons.DalmeVexRibbon.CleanerMenu.Items.Select(Function(item) item.Label)
         Dim expected = DalmeVex.CleanOption.GetItems().Select(Function(cleanOption) cleanOption.Label).Concat({"Multiple Options", "Cleaner Settings"})
         Assert.Equal(10, expected.Count())
         Assert.Equal(expected, cleanerLabels)

@@ -115,7 +115,7 @@ Public Class UserTests
 
     <Fact>
     Public Sub TheFreeTierRunsAFeatureOncePerIntervalAndAPaidUserAlways()
-        Dim tableOfContents = DalmeVex.Globals.Ribbons.Ribbon1.TableOfContentsButton
+        Dim tableOfContents = DalmeVex.Globals.Ribbons.DalmeVexRibbon.TableOfContentsButton
         Dim click = Function() As List(Of String)
                         Using dialogs As New Dialogs
                             dialogs.Answer(Of DalmeVex.TableOfContentsSelectionForm)(Sub(form) form.Close())
@@ -154,7 +154,7 @@ Public Class UserTests
     Public Sub AFreeUsersApiMarketplaceClickPassesTheGateAndIsCountedUnderTheMoreMenu()
         Dim user = SignIn(DalmeVex.SubscriptionId.LIGHT)
         Using dialogs As New Dialogs
-            DalmeVex.Globals.Ribbons.Ribbon1.APIMarketplaceButton.PerformClick()
+            DalmeVex.Globals.Ribbons.DalmeVexRibbon.APIMarketplaceButton.PerformClick()
             ' Past the gate the browser is started, which Mono cannot do here (see the README).
             Assert.Equal({"Cannot find the specified file"}, dialogs.Seen)
         End Using
@@ -175,7 +175,7 @@ Public Class UserTests
         Dim click = Sub()
                         Using dialogs As New Dialogs
                             dialogs.Answer(Of DalmeVex.TableOfContentsSelectionForm)(Sub(form) form.Close())
-                            DalmeVex.Globals.Ribbons.Ribbon1.TableOfContentsButton.PerformClick()
+                            DalmeVex.Globals.Ribbons.DalmeVexRibbon.TableOfContentsButton.PerformClick()
                         End Using
                     End Sub
         click()
@@ -209,7 +209,7 @@ Public Class UserTests
                     form.SettingsTabControl.SelectedTab = form.AboutTabPage
                     form.Close()
                 End Sub)
-            DalmeVex.Globals.Ribbons.Ribbon1.SettingsButton.PerformClick()
+            DalmeVex.Globals.Ribbons.DalmeVexRibbon.SettingsButton.PerformClick()
             Assert.Equal({"SettingsForm", "User could not be found"}, dialogs.Seen)
         End Using
         Assert.Null(DalmeVex.UserService.GetInstance().UserInfo)

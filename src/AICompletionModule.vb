@@ -312,8 +312,7 @@ Public Module AICompletionModule
     Private Function GetOutputRange(inputsWithOutputCell As List(Of Tuple(Of String, Range))) As Range
         GetOutputRange = Nothing
         For Each inputWithOutputCell As Tuple(Of String, Range) In inputsWithOutputCell
-            Dim outputRange As Range = inputWithOutputCell.Item2
-            Utils.Union(GetOutputRange, outputRange)
+            Utils.Union(GetOutputRange, inputWithOutputCell.Item2)
         Next
     End Function
 

@@ -91,8 +91,7 @@ Module CellLockingModule
       For Each sheetNameCell As Excel.Range In range
         ' A name whose sheet was renamed or deleted since is left out.
         If sheetNameCell.Value IsNot Nothing AndAlso SheetExists(sheetNameCell.Value, workbook.Sheets)
-          Dim sheetsWithoutDefaultCellLockName As Excel.Worksheet = workbook.Sheets(sheetNameCell.Value)
-          sheetsWithoutDefaultCellLock.Add(sheetsWithoutDefaultCellLockName)
+          sheetsWithoutDefaultCellLock.Add(workbook.Sheets(sheetNameCell.Value))
         End If
       Next
     End If

@@ -33,7 +33,6 @@ Public Class SettingsForm
         Else
             MileRadioButton.Checked = True
         End If
-        mapSettings = Nothing
         Dim cleanerSettings As CleanerSettings = settings.CleanerSettings
         ' Any target other than ALL_SHEETS is shown as the active sheet.
         If cleanerSettings.TargetSheet = TargetSheet.ALL_SHEETS Then
@@ -45,13 +44,11 @@ Public Class SettingsForm
         FormulaCellColorButton.BackColor = cleanerSettings.FormulaCellColor
         ExternalFormulaCellColorButton.BackColor = cleanerSettings.ExternalFormulaCellColor
         SetSelectedFont(CleanerFontBrowseButton, cleanerSettings.Font)
-        cleanerSettings = Nothing
         Dim generalSettings As GeneralSettings = settings.GeneralSettings
         TableHeaderInteriorColorButton.BackColor = generalSettings.TableHeaderInteriorColor
         TableHeaderFontColorButton.BackColor = generalSettings.TableHeaderFontColor
         SetSelectedFont(TableHeaderFontButton, generalSettings.TableHeaderFont)
         SetSelectedFont(TableBodyFontButton, generalSettings.TableBodyFont)
-        generalSettings = Nothing
         EnableOrDisableGeneralSettings()
         ShowOrHideFunctionalities(settings.RibbonSettings)
         UpdateUserInformation(UserService.GetInstance().UserInfo)
@@ -143,7 +140,7 @@ Public Class SettingsForm
             label = CType(control, RibbonMenu).Label
         Else
             ' Other control types have no Label here, so the Tag string is shown instead.
-            label = CType(CType(control, Microsoft.Office.Tools.Ribbon.RibbonComponent).Tag, String)
+            label = CType(control.Tag, String)
         End If
         Return label
     End Function
@@ -195,12 +192,12 @@ Public Class SettingsForm
             For Each ribbonItem As RibbonControl In currentGroup.Items
                 ' Only ribbon items with a non-empty Tag get a row. That Tag is the key used in
                 ' FunctionalityHidden.
-                If Not String.IsNullOrEmpty(CStr(CType(ribbonItem, Microsoft.Office.Tools.Ribbon.RibbonComponent).Tag)) Then
+                If Not String.IsNullOrEmpty(CStr(ribbonItem.Tag)) Then
                     Dim rowIndex As Integer = FunctionalitiesDataGridView.Rows.Add
                     Dim row As DataGridViewRow = FunctionalitiesDataGridView.Rows(rowIndex)
                     row.Tag = ribbonItem
                     row.Cells(0).Value = GetLabel(ribbonItem)
-                    row.Cells(FUNCTIONALITY_HIDDEN_COLUMN_INDEX).Value = IsFunctionalityHidden(ribbonSettings.FunctionalityHidden, CStr(CType(ribbonItem, Microsoft.Office.Tools.Ribbon.RibbonComponent).Tag))
+                    row.Cells(FUNCTIONALITY_HIDDEN_COLUMN_INDEX).Value = IsFunctionalityHidden(ribbonSettings.FunctionalityHidden, CStr(ribbonItem.Tag))
                 End If
             Next
         Next

@@ -188,7 +188,7 @@ Public Module Utils
     Public Function GetColorOrExcelNoIndexColor(color As Color) As Object
         ' Transparent maps to Excel's "no colour" index. Any other colour is passed through
         ' unchanged.
-        Return CType(IIf(color = Color.Transparent, XlColorIndex.xlColorIndexNone, color), Object)
+        Return IIf(color = Color.Transparent, XlColorIndex.xlColorIndexNone, color)
     End Function
 
     Public Sub SetFont(cell As Range, font As Drawing.Font, color As Color)
@@ -230,8 +230,7 @@ Public Module Utils
 
     Public Function GetLastRow(sheet As Worksheet) As Integer
         ' Finds the last non-empty row in column A. On an empty column this returns 1.
-        Dim lastRow As Integer = DirectCast(sheet.Cells(sheet.Rows.Count, 1), Range).End(XlDirection.xlUp).Row
-        Return lastRow
+        Return DirectCast(sheet.Cells(sheet.Rows.Count, 1), Range).End(XlDirection.xlUp).Row
     End Function
 
     Public Function CreateMenuButton(label As String, clickHandler As Microsoft.Office.Tools.Ribbon.RibbonControlEventHandler) As Microsoft.Office.Tools.Ribbon.RibbonButton

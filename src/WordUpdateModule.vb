@@ -41,9 +41,8 @@ Module WordUpdateModule
     End Sub
 
     Private Sub UpdateFieldLinks(fields As Fields, activeWorkbook As Excel.Workbook)
-        Dim fieldsCount As Integer = fields.Count
         ' Word collections are 1-based, and Count is read once before the loop.
-        For i As Integer = 1 To fieldsCount Step 1
+        For i As Integer = 1 To fields.Count
             Dim wordField As Field = fields(i)
             If wordField.Type = WdFieldType.wdFieldLink AndAlso UpdateLinksModule.IsExcelSource(wordField.LinkFormat.SourceFullName) Then
                 ' The source becomes the workbook path alone, and no sheet or range part of the

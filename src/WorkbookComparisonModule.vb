@@ -177,8 +177,7 @@ Module WorkbookComparisonModule
         ' Union only accepts ranges on the same sheet. The second sheet's used-range address is
         ' therefore resolved on the first sheet, which adds cells that are used only in the second
         ' sheet.
-        For Each usedRange As Range In Globals.ThisAddIn.Application.Union(firstWorksheet.UsedRange, firstWorksheet.Range(secondWorksheet.UsedRange.Address))
-            Dim firstCell = usedRange
+        For Each firstCell As Range In Globals.ThisAddIn.Application.Union(firstWorksheet.UsedRange, firstWorksheet.Range(secondWorksheet.UsedRange.Address))
             ' Cells are paired by address, so sheets with different names are compared position by
             ' position.
             Dim secondCell = secondWorksheet.Range(firstCell.Address)

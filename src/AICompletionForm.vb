@@ -109,7 +109,7 @@ Public Class AICompletionForm
             ResponseTextBox.Text = response.Choices(0).Text
             generatedSubName = Nothing
         Else
-            MessageBox.Show("No results", Constants.WARNING_TITLE)
+            MessageBox.Show(AICompletionModule.NO_RESULTS_MESSAGE, Constants.WARNING_TITLE)
         End If
     End Sub
 

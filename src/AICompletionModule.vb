@@ -28,7 +28,7 @@ Public Module AICompletionModule
         Dim inputsWithOutputCell As List(Of Tuple(Of String, Range)) = GetInputsWithOutputCell(selectedRange, True)
 
         If inputsWithOutputCell.Count = 0 Then
-            MessageBox.Show("Please select range with data", Constants.WARNING_TITLE)
+            MessageBox.Show(Constants.RANGE_WITH_DATA_MESSAGE, Constants.WARNING_TITLE)
             Exit Sub
         End If
 
@@ -62,7 +62,7 @@ Public Module AICompletionModule
         Dim inputsWithOutputCell As List(Of Tuple(Of String, Range)) = GetInputsWithOutputCell(selectedRange)
 
         If inputsWithOutputCell.Count = 0 Then
-            MessageBox.Show("Please select range with data", Constants.WARNING_TITLE)
+            MessageBox.Show(Constants.RANGE_WITH_DATA_MESSAGE, Constants.WARNING_TITLE)
             Exit Sub
         End If
 
@@ -86,7 +86,7 @@ Public Module AICompletionModule
         Dim inputsWithOutputCell As List(Of Tuple(Of String, Range)) = GetInputsWithOutputCell(selectedRange, True)
 
         If inputsWithOutputCell.Count = 0 Then
-            MessageBox.Show("Please select range with data", Constants.WARNING_TITLE)
+            MessageBox.Show(Constants.RANGE_WITH_DATA_MESSAGE, Constants.WARNING_TITLE)
             Exit Sub
         End If
 
@@ -117,7 +117,7 @@ Public Module AICompletionModule
                                     Next
 
                                     If data.Count = 0 Then
-                                        MessageBox.Show("Please select range with data", Constants.WARNING_TITLE)
+                                        MessageBox.Show(Constants.RANGE_WITH_DATA_MESSAGE, Constants.WARNING_TITLE)
                                         Exit Sub
                                     End If
 
@@ -157,7 +157,7 @@ Public Module AICompletionModule
                                                                 Next
 
                                                                 If entityNameToOutputColumn.Count = 0 Then
-                                                                    MessageBox.Show("Please select range with data", Constants.WARNING_TITLE)
+                                                                    MessageBox.Show(Constants.RANGE_WITH_DATA_MESSAGE, Constants.WARNING_TITLE)
                                                                     Exit Sub
                                                                 End If
 
@@ -218,7 +218,7 @@ Public Module AICompletionModule
     Sub PerformAITableCreation()
         Dim selectedCell As Range = Globals.ThisAddIn.Application.ActiveCell
         If String.IsNullOrWhiteSpace(selectedCell.Value()) Then
-            MessageBox.Show("Please select range with data", Constants.WARNING_TITLE)
+            MessageBox.Show(Constants.RANGE_WITH_DATA_MESSAGE, Constants.WARNING_TITLE)
             Exit Sub
         End If
 
@@ -245,7 +245,7 @@ Public Module AICompletionModule
         Dim inputsWithOutputCell As List(Of Tuple(Of String, Range)) = GetInputsWithOutputCell(selectedRange, True)
 
         If inputsWithOutputCell.Count = 0 Then
-            MessageBox.Show("Please select range with data", Constants.WARNING_TITLE)
+            MessageBox.Show(Constants.RANGE_WITH_DATA_MESSAGE, Constants.WARNING_TITLE)
             Exit Sub
         End If
 

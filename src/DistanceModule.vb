@@ -15,7 +15,7 @@ Module DistanceModule
         Dim settings As MapSettings = MainSettings.MapSettings
         Dim addressesWithOutputCell As List(Of Tuple(Of String, Range)) = GetAddressesWithOutputCell(Globals.ThisAddIn.Application.Selection)
         If addressesWithOutputCell.Count = 0 Then
-            MessageBox.Show("Please select range with data", WARNING_TITLE)
+            MessageBox.Show(RANGE_WITH_DATA_MESSAGE, WARNING_TITLE)
             Exit Sub
         End If
         ' The first address is the origin, and its output cell is never written.

@@ -45,7 +45,7 @@ Module MapModule
         Next
 
         If String.IsNullOrEmpty(markersUrl) Then
-            MessageBox.Show("Please select range with data", WARNING_TITLE)
+            MessageBox.Show(RANGE_WITH_DATA_MESSAGE, WARNING_TITLE)
             Exit Sub
         End If
 

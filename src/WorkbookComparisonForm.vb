@@ -129,7 +129,7 @@ Public Class WorkbookComparisonForm
                 sheetName = worksheet.Name
 
                 'Cannot compare the COMPARISON_RESULTS
-                If sheetName <> "COMPARISON_RESULTS" Then
+                If sheetName <> WorkbookComparisonModule.COMPARISON_DIFFERENCES_SHEET_NAME Then
                     comboBox.Items.Add(sheetName)
                 End If
             Next

@@ -95,7 +95,7 @@ Module WorkbookComparisonModule
         ' Each run overwrites the previous results rather than appending to them.
         comparisonDifferencesSheet.Rows.ClearContents()
 
-        comparisonDifferencesSheet.Cells(1, 1) = GetWorkbookName(comparisonResults.FirstWorkbook)
+        comparisonDifferencesSheet.Cells(1, SHEET_NAME_COLUMN) = GetWorkbookName(comparisonResults.FirstWorkbook)
         comparisonDifferencesSheet.Cells(
             1, GetSecondWorkbookColumn(SHEET_NAME_COLUMN)) = GetWorkbookName(comparisonResults.SecondWorkbook)
         ' Row 1 holds the workbook names. Each sheet starts at the current row, with one row per

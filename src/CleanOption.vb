@@ -25,17 +25,17 @@ Public Class CleanOption
     ''' until it is also added here.
     ''' </summary>
     Public Shared Function GetItems() As CleanOption()
-        Dim arr As List(Of CleanOption) = New List(Of CleanOption)
+        Dim items As List(Of CleanOption) = New List(Of CleanOption)
 
-        arr.Add(BREAK_ALL_EXTERNAL_LINKS)
-        arr.Add(CLEAN_CELLS_OUTSIDE_PRINT_AREA)
-        arr.Add(DEFAULT_WORKBOOK_FONT)
-        arr.Add(FONT_COLOR_BY_CELL_TYPE)
-        arr.Add(HARDCODE_WORKBOOK)
-        arr.Add(DELETE_HIDDEN_ROWS_AND_COLUMNS)
-        arr.Add(DELETE_ALL_COMMENTS)
-        arr.Add(DELETE_NAMED_RANGES)
+        items.Add(BREAK_ALL_EXTERNAL_LINKS)
+        items.Add(CLEAN_CELLS_OUTSIDE_PRINT_AREA)
+        items.Add(DEFAULT_WORKBOOK_FONT)
+        items.Add(FONT_COLOR_BY_CELL_TYPE)
+        items.Add(HARDCODE_WORKBOOK)
+        items.Add(DELETE_HIDDEN_ROWS_AND_COLUMNS)
+        items.Add(DELETE_ALL_COMMENTS)
+        items.Add(DELETE_NAMED_RANGES)
 
-        Return arr.ToArray
+        Return items.ToArray
     End Function
 End Class

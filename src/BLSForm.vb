@@ -67,10 +67,10 @@ Public Class BLSForm
 
     Private Sub BLSForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' With ShowUpDown only the month and year are edited, and the day keeps its initial value.
-        StartDateTimePicker.CustomFormat = "MM/yyyy"
+        StartDateTimePicker.CustomFormat = BLSModule.MONTH_YEAR_FORMAT
         StartDateTimePicker.ShowUpDown = True
 
-        EndDateTimePicker.CustomFormat = "MM/yyyy"
+        EndDateTimePicker.CustomFormat = BLSModule.MONTH_YEAR_FORMAT
         EndDateTimePicker.ShowUpDown = True
 
         ' This raises CheckedChanged, so the group swap and resets run here while the lists are
